@@ -191,7 +191,7 @@ Module mod_system
                         ' 'Einlesefehler' entry, and zeile is Nothing in that case. A failing line
                         ' ends only the current file; the next file is still read. debugLog is not
                         ' cleared here, so each call hands the whole list to log_debug again.
-                        Call log_debug(pfad_ordner_config, mod_variablen.debugLog)
+                        Call log_debug(pfad_ordner_config & "\debug.log", mod_variablen.debugLog)
 
                     End Try
                 End Using
@@ -522,7 +522,7 @@ Module mod_system
                     Finally
                         ' Abschlussarbeiten
                         mod_variablen.debugLog.Add("Einlesefehler: " & datei.ToString() & " - Fehlerzeile: " & zeile)
-                        Call log_debug(pfad_ordner_config, mod_variablen.debugLog)
+                        Call log_debug(pfad_ordner_config & "\debug.log", mod_variablen.debugLog)
                     End Try
                 End Using
             Next
@@ -658,7 +658,7 @@ Module mod_system
                     Finally
                         ' Abschlussarbeiten
                         mod_variablen.debugLog.Add("Einlesefehler: " & datei.ToString() & " - Fehlerzeile: " & zeile)
-                        Call log_debug(pfad_ordner_config, mod_variablen.debugLog)
+                        Call log_debug(pfad_ordner_config & "\debug.log", mod_variablen.debugLog)
                     End Try
                 End Using
             Next
@@ -815,7 +815,7 @@ Module mod_system
                     Finally
                         ' Abschlussarbeiten
                         mod_variablen.debugLog.Add("Einlesefehler: " & datei.ToString() & " - Fehlerzeile: " & zeile)
-                        Call log_debug(pfad_ordner_config, mod_variablen.debugLog)
+                        Call log_debug(pfad_ordner_config & "\debug.log", mod_variablen.debugLog)
                     End Try
                 End Using
             Next
