@@ -225,7 +225,7 @@ Module mod_ersatz
         End If
 
         ' A first entry of -1 marks "no replacement" and returns before any hex parsing.
-        If ersatz(0) = -1 Then Return -1
+        If ersatz(0) = "-1" Then Return -1
 
         If ersatz.Count > 1 Then 'es gibt mehr als einen ID
             'zufällige Ersatz-ID ermitteln:
