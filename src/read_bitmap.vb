@@ -348,6 +348,7 @@ Module read_bitmap
                         'ersatz gezielt einsetzen an position 4
                         If hoehenstufe > 1 Then
                             For u = 0 To hoehenstufe - 1
+                                ersatzposition = f_map_get_index(x, pos_y + u)
                                 If karte(ersatzposition + 2) = 0 Then 'und überschreibe
                                     ' The second pass only touches cells marked here.
                                     karte_ersatz(x, pos_y + u) = True 'Ersatz ist hier schon erledigt
@@ -357,7 +358,6 @@ Module read_bitmap
                                     ' yields 1,2,3,3,2 after the +1.
                                     Dim mittel As Integer = CInt(Math.Round(hoehenstufe / 2 - mittelx + 0.4))
                                     ersatz = get_ersatz_id_int(ballungsraum, ID, mittel + 1, 1)
-                                    ersatzposition = f_map_get_index(x, pos_y + u)
                                     bytevar = System.BitConverter.GetBytes(ersatz)
                                     If ersatz <> 0 Then
                                         karte(ersatzposition + 2) = bytevar(0)
