@@ -179,10 +179,9 @@ Module read_bitmap
         For floca = 0 To map_hoehe * 8 - 1
             For x = 0 To map_breite * 8 - 1
                 Dim geändert As Boolean = False
-                ' Without karte_neu no cell counts as changed, so the whole pass leaves the map
-                ' and statics untouched.
+                ' Without karte_neu, as from the import, every cell counts as changed.
                 If IsNothing(karte_neu) Then
-                    geändert = False
+                    geändert = True
                 Else
                     ' A cell is recalculated if it, or its east, south or south-east neighbour,
                     ' was written from the bitmap.
