@@ -7,8 +7,9 @@ Imports System.Drawing
 Public Class Form_Optionen
 
     Private Sub bt_zurück_Click(sender As Object, e As EventArgs) Handles bt_zurück.Click
-        ' Hiding keeps this instance and its settings for the next opening.
-        Me.Hide()
+        ' Close ends ShowDialog; a form shown with ShowDialog is only hidden by it, not disposed,
+        ' so this instance and its settings come back at the next opening.
+        Me.Close()
         Form_Hauptfenster.Focus()
     End Sub
 
