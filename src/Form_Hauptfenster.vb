@@ -289,9 +289,15 @@ Public Class Form_Hauptfenster
 
     Private Sub Link_versionscheck_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles Link_versionscheck.LinkClicked
         Link_versionscheck.LinkVisited = True
-        ' Opens the address with the system's default handler. The Tag set in the designer is not
-        ' read here.
-        System.Diagnostics.Process.Start("http://mapsite.example/map/mass")
+        ' Opens the address with the system's default handler. Mono's shell execute does not hand
+        ' an address on, so on Unix it goes to the desktop's xdg-open. The Tag set in the designer
+        ' is not read here.
+        Dim adresse As String = "http://mapsite.example/map/mass"
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            System.Diagnostics.Process.Start("xdg-open", adresse)
+        Else
+            System.Diagnostics.Process.Start(adresse)
+        End If
     End Sub
 
 #End Region
