@@ -112,6 +112,8 @@ Module mod_import
                             If längen > x_bis Then x_bis = längen
                             If höhen > y_bis Then y_bis = höhen
                             Dim [static] As Integer
+                            ' Each cell takes three bytes: id low, id high, height.
+                            pos = f_map_get_index(längen, höhen)
                             ' A result of -1 leaves the map cell untouched, and 0 keeps the id
                             ' read from the line. Any other value replaces the id, and a z above
                             ' -999 also replaces the height.
@@ -135,8 +137,6 @@ Module mod_import
                                     End If
                                 End If
                             End If
-                            ' Each cell takes three bytes: id low, id high, height.
-                            pos = f_map_get_index(längen, höhen)
                             If id_int <> -1 Then
                                 Karte(pos) = id_byte_1
                                 Karte(pos + 1) = id_byte_2

@@ -130,8 +130,8 @@ Public Class KartenTests
         Assert.Equal(0, Z(karte, 19, 23))
     End Sub
 
-    Private Sub Importiere(AutoÜbergänge As Boolean)
-        File.WriteAllBytes(map, NeueKarte(4, 0))
+    Private Sub Importiere(AutoÜbergänge As Boolean, Optional d_statics As Boolean = True)
+        File.WriteAllBytes(map, NeueKarte(4, 5))
         SchreibeStatics(statics, staidx, {})
         Dim mass As New List(Of String)
         For x = 0 To 3
@@ -140,15 +140,21 @@ Public Class KartenTests
             Next
         Next
         File.WriteAllLines(Path.Combine(ordner, "teil.mass"), mass)
-        import(NeuerWorker(), map, statics, staidx, Path.Combine(ordner, "teil.mass"), 20, 20, cfg, True, AutoÜbergänge)
+        import(NeuerWorker(), map, statics, staidx, Path.Combine(ordner, "teil.mass"), 20, 20, cfg, d_statics, AutoÜbergänge)
     End Sub
 
+    ''' <summary>
+    ''' The rule's static stands at the height the map had at its own cell before the import.
+    ''' </summary>
     <Fact>
     Sub Import_mit_Ersatzscripten_ersetzt_die_Textur()
-        Regeln("{MAP-ERSATZ}", "3 : 6")
-        Importiere(False)
+        Regeln("{MAP-ERSATZ} // Textur : Ersatz : Höhe : Static", "3 : 6:2:1F6")
+        Importiere(False, d_statics:=False)
         Dim karte = File.ReadAllBytes(map)
-        Assert.Equal({6, 6, 4}, {Id(karte, 20, 20), Id(karte, 23, 23), Id(karte, 24, 23)})
+        Assert.Equal({6, 2, 6, 4, 5}, {Id(karte, 20, 20), Z(karte, 20, 20), Id(karte, 23, 23), Id(karte, 24, 23), Z(karte, 24, 23)})
+        Dim neu = LeseStatics(statics, staidx)
+        Assert.Equal(16, neu.Count)
+        Assert.Equal({21, 22, &H1F6, 5}, StaticsBei(neu, 21, 22).Single().Take(4))
     End Sub
 
     <Fact>
