@@ -25,10 +25,10 @@ Module mod_import
         ' Both start at 0.
         karte = import_map(sender, pfad_input, x_von, y_von, karte, statics, karte_küste_static_übersicht, x_bis, y_bis, pfad_ordner_config, d_statics)
         If d_statics = True Then
-            ' Clears one cell beyond the imported area on every side, together with the matching
-            ' overview entries.
+            ' Clears one cell beyond the imported area on every side that has one, together with
+            ' the matching overview entries; at the map's west and north edges the zone starts at 0.
             delete_statics(x_von - 1, y_von - 1, x_bis + 1, y_bis + 1, statics)
-            karte_küste_static_übersicht = delete_static_entrys(x_von - 1, y_von - 1, x_bis + 1, y_bis + 1, karte_küste_static_übersicht)
+            karte_küste_static_übersicht = delete_static_entrys(Math.Max(x_von - 1, 0), Math.Max(y_von - 1, 0), x_bis + 1, y_bis + 1, karte_küste_static_übersicht)
         End If
         statics = import_statics(sender, pfad_input, x_von, y_von, statics, karte_küste_static_übersicht, pfad_ordner_config, d_statics)
 

@@ -107,6 +107,12 @@ Public Class JobTests
         Assert.Equal(101, StaticsBei(neu, 50, 50).Single()(2))
         Assert.Equal({41, 30, &H1F4, 3}, StaticsBei(neu, 41, 30).Single().Take(4))
         Assert.Equal(2, neu.Count)
+
+        ' At the map's west and north edges the cleared zone starts at the edge.
+        import(NeuerWorker(), map, statics, staidx, Path.Combine(ordner, "teil.mass"), 0, 0, "", True, False)
+        karte = File.ReadAllBytes(map)
+        Assert.Equal({&H203, 4}, {Id(karte, 0, 0), Id(karte, 1, 1)})
+        Assert.Equal({1, 0, &H1F4, 3}, StaticsBei(LeseStatics(statics, staidx), 1, 0).Single().Take(4))
     End Sub
 
     <Fact>
