@@ -225,8 +225,8 @@ Module mod_import
 
                         höhen = höhen + Int(y_von)
 
+                        id_int = get_ersatz_id(ersatz_tile, byte_to_integer(id_byte_1, id_byte_2), z_pos_zelle, [static])
                         If (längen < map_breite * 8 And höhen < map_hoehe * 8 And längen >= 0 And höhen >= 0) And Not id_int = -1 Then
-                            id_int = get_ersatz_id(ersatz_tile, byte_to_integer(id_byte_1, id_byte_2), z_pos_zelle, [static])
                             ' Only a positive result replaces the id. Otherwise the object keeps
                             ' the id from the line.
                             If id_int > 0 Then

@@ -138,23 +138,26 @@ Public Class KartenTests
             For y = 0 To 3
                 mass.Add("<MAP>{" & x & "#" & y & "#3#0#0}")
             Next
+            mass.Add("<STATIC>{0#0#" & x + 1 & "#" & x + 1 & "#" & x + 1 & "#0#0#0}")
         Next
         File.WriteAllLines(Path.Combine(ordner, "teil.mass"), mass)
         import(NeuerWorker(), map, statics, staidx, Path.Combine(ordner, "teil.mass"), 20, 20, cfg, d_statics, AutoÜbergänge)
     End Sub
 
     ''' <summary>
-    ''' The rule's static stands at the height the map had at its own cell before the import.
+    ''' The rule's static stands at the height the map had at its own cell before the import; a
+    ''' static whose rule gives -1 is left out, and only that one.
     ''' </summary>
     <Fact>
     Sub Import_mit_Ersatzscripten_ersetzt_die_Textur()
-        Regeln("{MAP-ERSATZ} // Textur : Ersatz : Höhe : Static", "3 : 6:2:1F6")
+        Regeln("{MAP-ERSATZ} // Textur : Ersatz : Höhe : Static", "3 : 6:2:1F6", "{STATIC-ERSATZ}", "200 : -1")
         Importiere(False, d_statics:=False)
         Dim karte = File.ReadAllBytes(map)
         Assert.Equal({6, 2, 6, 4, 5}, {Id(karte, 20, 20), Z(karte, 20, 20), Id(karte, 23, 23), Id(karte, 24, 23), Z(karte, 24, 23)})
         Dim neu = LeseStatics(statics, staidx)
-        Assert.Equal(16, neu.Count)
+        Assert.Equal(19, neu.Count)
         Assert.Equal({21, 22, &H1F6, 5}, StaticsBei(neu, 21, 22).Single().Take(4))
+        Assert.Equal({"21 21 256", "23 23 768", "24 24 1024"}, neu.Where(Function(s) s(2) <> &H1F6).OrderBy(Function(s) s(0)).Select(Function(s) String.Join(" ", s.Take(3))))
     End Sub
 
     <Fact>
