@@ -11,7 +11,7 @@ if [ -z "${DISPLAY:-}" ]; then
   anzeige=$(mktemp)
   Xvfb -displayfd 3 -screen 0 1280x1024x24 -nolisten tcp 3>"$anzeige" 2>/dev/null &
   xvfb=$!
-  trap 'kill "$xvfb" 2>/dev/null; rm -f "$anzeige"' EXIT
+  trap 'kill "$xvfb" 2>/dev/null; wait "$xvfb" 2>/dev/null; rm -f "$anzeige"' EXIT
   for _ in $(seq 100); do [ -s "$anzeige" ] && break; sleep 0.1; done
   export DISPLAY=":$(cat "$anzeige")"
 fi
