@@ -120,18 +120,22 @@ Module mod_statidx
             Return 0
         End If
 
-        pos = (block * 12) + 0
-        data_0 = staidx(pos + 0)
-        data_1 = staidx(pos + 1)
-        data_2 = staidx(pos + 2)
-        data_3 = staidx(pos + 3)
         ' An entry whose start is all 255 or all zero is treated as unset and continues where the
-        ' previous block ended, checked recursively back towards block 0.
-        If (data_0 = 255 And data_1 = 255 And data_2 = 255 And data_3 = 255) Or (data_0 = 0 And data_1 = 0 And data_2 = 0 And data_3 = 0) Then
-            re = staidx_get_start(block - 1, staidx) + staidx_get_länge(block - 1, staidx)
-        Else
-            re = byte_to_integer(data_0, data_1, data_2, data_3)
-        End If
+        ' previous block ended. The loop walks back towards block 0 and adds up the lengths on the
+        ' way, so a long run of unset entries does not nest one call per block.
+        Do
+            pos = (block * 12) + 0
+            data_0 = staidx(pos + 0)
+            data_1 = staidx(pos + 1)
+            data_2 = staidx(pos + 2)
+            data_3 = staidx(pos + 3)
+            If (data_0 = 255 And data_1 = 255 And data_2 = 255 And data_3 = 255) Or (data_0 = 0 And data_1 = 0 And data_2 = 0 And data_3 = 0) Then
+                block -= 1
+                re += staidx_get_länge(block, staidx)
+            Else
+                Return re + byte_to_integer(data_0, data_1, data_2, data_3)
+            End If
+        Loop Until block = 0
         Return re
     End Function
 

@@ -82,8 +82,25 @@ Public Class JobTests
             Assert.Equal(100, hf.pb_status.Value)
             hf.btn_clear_log.PerformClick()
             Assert.Equal("", hf.txt_log.Text)
+
+            ' On a map of the default size, a static far from block 0 is found through all the
+            ' unset index entries before its block.
+            map_breite = 768
+            map_hoehe = 512
+            SchreibeStatics(hf.txt_pfad_static.Text, hf.txt_pfad_staidx.Text, {({6000, 4000, &H1F4, 3, 0})})
+            Using datei = File.Create(hf.txt_pfad_map.Text)
+                datei.SetLength(768L * 512 * 196)
+            End Using
+            hf.txt_pfad_output.Text = Path.Combine(ordner, "weit.mass")
+            hf.txt_x_von.Text = "6000"
+            hf.txt_x_bis.Text = "6000"
+            hf.txt_y_von.Text = "4000"
+            hf.txt_y_bis.Text = "4000"
+            Assert.Contains("-Alles Erledigt.-", KlickeUndWarte(hf, hf.btn_export))
+            Assert.Equal({"<MAP>{0#0#0#0#0}", "<STATIC>{0#244#1#0#0#3#0#0}"}, File.ReadAllLines(Path.Combine(ordner, "weit.mass")))
         Finally
             hf.Close()
+            KleineKarte()
         End Try
         Assert.Equal({"<MAP>{0#0#3#2#251}", "<MAP>{0#1#1#0#0}", "<MAP>{1#0#1#0#0}", "<MAP>{1#1#4#0#7}", "<STATIC>{0#244#1#1#0#3#2#1}"},
                      File.ReadAllLines(Path.Combine(ordner, "teil.mass")))
