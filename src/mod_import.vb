@@ -92,7 +92,7 @@ Module mod_import
             auslesen = leseobjekt_karte_map.ReadLine
             Dim i As Integer = 0
             Do While auslesen IsNot Nothing
-                If StrComp(auslesen.Substring(0, 5), "<MAP>", vbTextCompare) = 0 Then
+                If StrComp(Left(auslesen, 5), "<MAP>", vbTextCompare) = 0 Then
                     auslesen = Replace(auslesen, "{", "")
                     auslesen = Replace(auslesen, "}", "")
                     auslesen = Replace(auslesen, "<MAP>", "")
@@ -203,7 +203,7 @@ Module mod_import
             auslesen = leseobjekt_karte_static.ReadLine
             Dim i As Integer = 0
             Do While auslesen IsNot Nothing
-                If StrComp(auslesen.Substring(0, 8), "<STATIC>", vbTextCompare) = 0 Then
+                If StrComp(Left(auslesen, 8), "<STATIC>", vbTextCompare) = 0 Then
                     auslesen = Replace(auslesen, "{", "")
                     auslesen = Replace(auslesen, "}", "")
                     auslesen = Replace(auslesen, "<STATIC>", "")

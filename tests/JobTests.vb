@@ -113,7 +113,8 @@ Public Class JobTests
         Dim map = Path.Combine(ordner, "map0.mul"), statics = Path.Combine(ordner, "statics0.mul"), staidx = Path.Combine(ordner, "staidx0.mul")
         File.WriteAllBytes(map, NeueKarte(1, 0))
         SchreibeStatics(statics, staidx, {({40, 30, 100, 0, 0}), ({50, 50, 101, 0, 0})})
-        File.WriteAllLines(Path.Combine(ordner, "teil.mass"), {"<MAP>{0#0#3#2#251}", "<MAP>{1#1#4#0#7}", "<STATIC>{0#244#1#1#0#3#0#0}"})
+        ' The blank line is passed over.
+        File.WriteAllLines(Path.Combine(ordner, "teil.mass"), {"<MAP>{0#0#3#2#251}", "", "<MAP>{1#1#4#0#7}", "<STATIC>{0#244#1#1#0#3#0#0}"})
 
         import(NeuerWorker(), map, statics, staidx, Path.Combine(ordner, "teil.mass"), 40, 30, "", True, False)
 
