@@ -23,13 +23,17 @@ Module mod_import
         Dim y_bis As Integer
         ' x_bis and y_bis come back as the largest in-map coordinates seen among the <MAP> lines.
         ' Both start at 0.
-        karte = import_map(sender, pfad_input, x_von, y_von, karte, statics, karte_küste_static_übersicht, x_bis, y_bis, pfad_ordner_config, d_statics)
+        ' Objects that cell rules add are held apart until the clearing is done, so it cannot
+        ' remove them either.
+        Dim regel_statics As New List(Of class_statics_imRam)
+        karte = import_map(sender, pfad_input, x_von, y_von, karte, statics, regel_statics, karte_küste_static_übersicht, x_bis, y_bis, pfad_ordner_config, d_statics)
         If d_statics = True Then
             ' Clears one cell beyond the imported area on every side that has one, together with
             ' the matching overview entries; at the map's west and north edges the zone starts at 0.
             delete_statics(x_von - 1, y_von - 1, x_bis + 1, y_bis + 1, statics)
             karte_küste_static_übersicht = delete_static_entrys(Math.Max(x_von - 1, 0), Math.Max(y_von - 1, 0), x_bis + 1, y_bis + 1, karte_küste_static_übersicht)
         End If
+        statics.AddRange(regel_statics)
         statics = import_statics(sender, pfad_input, x_von, y_von, statics, karte_küste_static_übersicht, pfad_ordner_config, d_statics)
 
         If AutoÜbergänge = True Then
@@ -48,8 +52,8 @@ Module mod_import
     ''' <summary>
     ''' Passes through to import_mod_map and returns the map array it gives back.
     ''' </summary>
-    Function import_map(ByVal sender As Object, ByVal pfad_input As String, ByVal x_von As Integer, ByVal y_von As Integer, ByVal Karte() As Byte, ByRef statics As List(Of class_statics_imRam), ByRef karte_küste_static_übersicht As Boolean(,), ByRef x_bis As Integer, ByRef y_bis As Integer, Optional ByVal pfad_ordner_config As String = "", Optional ByVal d_statics As Boolean = False) As Byte()
-        Karte = import_mod_map(sender, Karte, statics, karte_küste_static_übersicht, pfad_input, x_von, y_von, x_bis, y_bis, pfad_ordner_config, d_statics)
+    Function import_map(ByVal sender As Object, ByVal pfad_input As String, ByVal x_von As Integer, ByVal y_von As Integer, ByVal Karte() As Byte, ByRef statics As List(Of class_statics_imRam), ByVal regel_statics As List(Of class_statics_imRam), ByRef karte_küste_static_übersicht As Boolean(,), ByRef x_bis As Integer, ByRef y_bis As Integer, Optional ByVal pfad_ordner_config As String = "", Optional ByVal d_statics As Boolean = False) As Byte()
+        Karte = import_mod_map(sender, Karte, statics, regel_statics, karte_küste_static_übersicht, pfad_input, x_von, y_von, x_bis, y_bis, pfad_ordner_config, d_statics)
         Return Karte
     End Function
 
@@ -61,9 +65,9 @@ Module mod_import
     ''' <summary>
     ''' Reads each "&lt;MAP&gt;{x#y#id1#id2#z}" line, shifts it by x_von/y_von and writes it into
     ''' the map bytes. Replacement rules come from the config folder; without one the tables stay
-    ''' empty.
+    ''' empty. Objects that a rule adds go into regel_statics, not into statics.
     ''' </summary>
-    Function import_mod_map(ByVal sender As Object, ByVal karte() As Byte, ByRef statics As List(Of class_statics_imRam), ByRef karte_küste_static_übersicht As Boolean(,), ByVal pfad_input As String, ByVal x_von As Integer, ByVal y_von As Integer, ByRef x_bis As Integer, ByRef y_bis As Integer, ByVal pfad_ordner_config As String, Optional ByVal d_statics As Boolean = False) As Byte()
+    Function import_mod_map(ByVal sender As Object, ByVal karte() As Byte, ByRef statics As List(Of class_statics_imRam), ByVal regel_statics As List(Of class_statics_imRam), ByRef karte_küste_static_übersicht As Boolean(,), ByVal pfad_input As String, ByVal x_von As Integer, ByVal y_von As Integer, ByRef x_bis As Integer, ByRef y_bis As Integer, ByVal pfad_ordner_config As String, Optional ByVal d_statics As Boolean = False) As Byte()
         Dim kürzer As Integer = 0
         Dim dateilänge As Integer = import_ermittel_dateilänge(pfad_input)
         ' Upper bounds are inclusive, giving 4097 entries for cell ids and 16383 for object ids.
@@ -133,7 +137,7 @@ Module mod_import
                                     ' An object is added only where the overview has no entry for
                                     ' the cell.
                                     If karte_küste_static_übersicht(längen, höhen) = False Then
-                                        f_statics_add_static([static], längen, höhen, bit_8, statics)
+                                        f_statics_add_static([static], längen, höhen, bit_8, regel_statics)
                                     End If
                                 End If
                             End If

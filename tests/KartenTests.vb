@@ -130,7 +130,7 @@ Public Class KartenTests
         Assert.Equal(0, Z(karte, 19, 23))
     End Sub
 
-    Private Sub Importiere(AutoÜbergänge As Boolean, Optional d_statics As Boolean = True)
+    Private Sub Importiere(AutoÜbergänge As Boolean)
         File.WriteAllBytes(map, NeueKarte(4, 5))
         SchreibeStatics(statics, staidx, {})
         Dim mass As New List(Of String)
@@ -141,17 +141,18 @@ Public Class KartenTests
             mass.Add("<STATIC>{0#0#" & x + 1 & "#" & x + 1 & "#" & x + 1 & "#0#0#0}")
         Next
         File.WriteAllLines(Path.Combine(ordner, "teil.mass"), mass)
-        import(NeuerWorker(), map, statics, staidx, Path.Combine(ordner, "teil.mass"), 20, 20, cfg, d_statics, AutoÜbergänge)
+        import(NeuerWorker(), map, statics, staidx, Path.Combine(ordner, "teil.mass"), 20, 20, cfg, True, AutoÜbergänge)
     End Sub
 
     ''' <summary>
     ''' The rule's static stands at the height the map had at its own cell before the import; a
-    ''' static whose rule gives -1 is left out, and only that one.
+    ''' static whose rule gives -1 is left out, and only that one. Clearing the import zone leaves
+    ''' the rules' statics in place.
     ''' </summary>
     <Fact>
     Sub Import_mit_Ersatzscripten_ersetzt_die_Textur()
         Regeln("{MAP-ERSATZ} // Textur : Ersatz : Höhe : Static", "3 : 6:2:1F6", "{STATIC-ERSATZ}", "200 : -1")
-        Importiere(False, d_statics:=False)
+        Importiere(False)
         Dim karte = File.ReadAllBytes(map)
         Assert.Equal({6, 2, 6, 4, 5}, {Id(karte, 20, 20), Z(karte, 20, 20), Id(karte, 23, 23), Id(karte, 24, 23), Z(karte, 24, 23)})
         Dim neu = LeseStatics(statics, staidx)
