@@ -36,9 +36,9 @@ Public Class Form_Optionen
     End Sub
 
     Private Sub bt_speichern_Click(sender As Object, e As EventArgs) Handles bt_speichern.Click
-        ' Entered 6144 stores 768.
-        map_breite = Int(txt_map_breite.Text) / 8
-        map_hoehe = Int(txt_map_höhe.Text) / 8
+        ' Entered 6144 stores 768. Text that is not a number is not stored, and its box stays red.
+        If IsNumeric(txt_map_breite.Text) Then map_breite = Int(txt_map_breite.Text) / 8
+        If IsNumeric(txt_map_höhe.Text) Then map_hoehe = Int(txt_map_höhe.Text) / 8
         ' Storing leaves the text unchanged, so TextChanged does not fire and the colours are
         ' refreshed here.
         txt_map_breite_TextChanged(sender, e)

@@ -186,10 +186,18 @@ Public Class JobTests
             gesehen.Clear()
             schritt = Sub()
                           gesehen.AddRange({opt.txt_map_breite.Text, opt.txt_map_höhe.Text, opt.txt_map_breite.BackColor})
+                          ' An empty box keeps the stored size.
+                          opt.txt_map_breite.Text = ""
+                          Try
+                              opt.bt_speichern.PerformClick()
+                          Catch ex As InvalidCastException
+                              gesehen.Add(ex.Message)
+                          End Try
+                          gesehen.AddRange({map_breite, opt.txt_map_breite.BackColor})
                           opt.bt_zurück.PerformClick()
                       End Sub
             Assert.True(OptionenÖffnen(hf, opt, schritt), "Zurück hat den Dialog nicht beendet")
-            Assert.Equal({"128", "96", Color.Green}, gesehen)
+            Assert.Equal({"128", "96", Color.Green, 16, Color.Red}, gesehen)
         Finally
             opt.Dispose()
             hf.Close()
