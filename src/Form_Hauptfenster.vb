@@ -85,7 +85,8 @@ Public Class Form_Hauptfenster
         If Not teste_benutzereingaben(1) Then
         ElseIf Not Exporter.IsBusy Then
             log("Exportiere Daten. Bitte warten. Dieser Prozess kann mehrere Minuten in Anspruch nehmen.")
-            Exporter.RunWorkerAsync()
+            ' The boxes are read here, on the interface thread, and handed to the worker.
+            Exporter.RunWorkerAsync({txt_pfad_map.Text, txt_pfad_static.Text, txt_pfad_staidx.Text, txt_pfad_output.Text, txt_x_von.Text, txt_x_bis.Text, txt_y_von.Text, txt_y_bis.Text})
         End If
 
 
@@ -95,7 +96,7 @@ Public Class Form_Hauptfenster
         If Not teste_benutzereingaben(2) Then
         ElseIf Not Importer.IsBusy Then
             log("Importiere Daten. Bitte warten. Dieser Prozess kann mehrere Minuten in Anspruch nehmen.")
-            Importer.RunWorkerAsync()
+            Importer.RunWorkerAsync({txt_pfad_map.Text, txt_pfad_static.Text, txt_pfad_staidx.Text, txt_pfad_input.Text, txt_x_von.Text, txt_y_von.Text, txt_pfad_ersatz.Text})
 
         End If
     End Sub
@@ -176,8 +177,9 @@ Public Class Form_Hauptfenster
     Private Sub Importer_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles Importer.DoWork
         ' Only the lower x and y values are passed, so the import uses the start corner as its
         ' placement. The upper bounds are not used here. A failed CInt conversion ends up in
-        ' e.Error.
-        import(sender, txt_pfad_map.Text, txt_pfad_static.Text, txt_pfad_staidx.Text, txt_pfad_input.Text, CInt(txt_x_von.Text), CInt(txt_y_von.Text), txt_pfad_ersatz.Text, del_static_imp, auto_übergänge)
+        ' e.Error. The box contents come from the click as e.Argument.
+        Dim eingaben As String() = e.Argument
+        import(sender, eingaben(0), eingaben(1), eingaben(2), eingaben(3), CInt(eingaben(4)), CInt(eingaben(5)), eingaben(6), del_static_imp, auto_übergänge)
     End Sub
 
     ''' <summary>
@@ -279,7 +281,7 @@ Public Class Form_Hauptfenster
         If Not teste_benutzereingaben(3) Then
         ElseIf Not MapMaker.IsBusy Then
             log("Importiere Daten. Bitte warten. Dieser Prozess kann mehrere Minuten in Anspruch nehmen.")
-            MapMaker.RunWorkerAsync()
+            MapMaker.RunWorkerAsync({pfad_map_bitmap.Text, pfad_map_zmap.Text, pfad_map_config.Text, pfad_map_output.Text, txt_map_static.Text, txt_map_staidx.Text})
         End If
     End Sub
 
@@ -305,8 +307,9 @@ Public Class Form_Hauptfenster
     Private Sub Exporter_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles Exporter.DoWork
         ' Int drops the fractional part before CInt, so "12.7" becomes 12 where CInt alone would
         ' round to 13. Text that is not a number throws here, and the worker hands the exception
-        ' to RunWorkerCompleted as e.Error.
-        export_data(sender, txt_pfad_map.Text, txt_pfad_static.Text, txt_pfad_staidx.Text, txt_pfad_output.Text, CInt(Int(txt_x_von.Text)), CInt(Int(txt_x_bis.Text)), CInt(Int(txt_y_von.Text)), CInt(Int(txt_y_bis.Text)))
+        ' to RunWorkerCompleted as e.Error. The box contents come from the click as e.Argument.
+        Dim eingaben As String() = e.Argument
+        export_data(sender, eingaben(0), eingaben(1), eingaben(2), eingaben(3), CInt(Int(eingaben(4))), CInt(Int(eingaben(5))), CInt(Int(eingaben(6))), CInt(Int(eingaben(7))))
     End Sub
 
     Private Sub Exporter_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles Exporter.ProgressChanged
@@ -325,8 +328,9 @@ Public Class Form_Hauptfenster
 
     Private Sub MapMaker_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles MapMaker.DoWork
         ' The option flags are read once when the run starts. Changes made in the options dialog
-        ' during a run do not affect that run.
-        bmp_to_map(sender, pfad_map_bitmap.Text, pfad_map_zmap.Text, pfad_map_config.Text, pfad_map_output.Text, txt_map_static.Text, txt_map_staidx.Text, auto_berghöhen, auto_ersatz, karte_vereinen, static_stay)
+        ' during a run do not affect that run. The paths come from the click as e.Argument.
+        Dim eingaben As String() = e.Argument
+        bmp_to_map(sender, eingaben(0), eingaben(1), eingaben(2), eingaben(3), eingaben(4), eingaben(5), auto_berghöhen, auto_ersatz, karte_vereinen, static_stay)
     End Sub
 
     Private Sub MapMaker_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles MapMaker.ProgressChanged
