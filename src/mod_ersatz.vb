@@ -69,7 +69,7 @@ Module mod_ersatz
 
         ' Returning Nothing from an Integer function yields 0, so out-of-range indexes, empty
         ' cells and short entries all give 0.
-        If sammlung.GetUpperBound(1) < zeile Or sammlung.GetUpperBound(0) < id Or sammlung.GetLowerBound(1) > zeile Or sammlung.GetLowerBound(0) > id Then Return Nothing
+        If sammlung.GetUpperBound(1) < zeile Or sammlung.GetUpperBound(0) < id Or sammlung.GetLowerBound(1) > zeile - 1 Or sammlung.GetLowerBound(0) > id Then Return Nothing
 
         If sammlung(id, zeile - 1) = vbNullString Then Return Nothing
 
