@@ -28,7 +28,7 @@ Module mod_export
         Dim bw = CType(sender, System.ComponentModel.BackgroundWorker)
         bw.ReportProgress(5001)
         ' FileMode.Open requires the map file to exist already.
-        stream_karte = New FileStream(pfad_karte, FileMode.Open)
+        stream_karte = New FileStream(pfad_karte, FileMode.Open, FileAccess.Read)
         Dim reader As New BinaryReader(stream_karte)
 
         ' Both bounds are inclusive.

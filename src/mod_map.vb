@@ -3,7 +3,7 @@ Module mod_map
     ''' Reads the whole file into memory. FileMode.Open fails if the file does not exist.
     ''' </summary>
     Function load_karte(ByVal pfad_karte As String) As Byte()
-        Dim datei_streamer As New System.IO.FileStream(pfad_karte, IO.FileMode.Open)
+        Dim datei_streamer As New System.IO.FileStream(pfad_karte, IO.FileMode.Open, IO.FileAccess.Read)
         Dim datei_leser As New System.IO.BinaryReader(datei_streamer)
         Dim inhalt As New List(Of Byte)
         datei_leser.BaseStream.Position = 0

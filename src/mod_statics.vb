@@ -37,7 +37,7 @@ Module mod_statics
     End Function
 
     Function load_statics(ByVal pfad_static As String, ByVal staidx As Byte()) As List(Of class_statics_imRam)
-        Dim FS As New FileStream(pfad_static, FileMode.Open)
+        Dim FS As New FileStream(pfad_static, FileMode.Open, FileAccess.Read)
         Dim BR As New BinaryReader(FS)
         Dim pos As Integer
         Dim länge As Integer

@@ -2,7 +2,7 @@ Option Compare Text
 Imports System.IO
 Module mod_statidx
     Function load_staidx(ByVal pfad_staidx As String) As Byte()
-        Dim FS_IN As New FileStream(pfad_staidx, FileMode.Open)
+        Dim FS_IN As New FileStream(pfad_staidx, FileMode.Open, FileAccess.Read)
         Dim BR As New BinaryReader(FS_IN)
         Dim byte_array_staidx As New List(Of Byte)
 
