@@ -189,9 +189,10 @@ Module mod_system
                         mod_variablen.debugLog.Add("Einlesefehler: " & datei.ToString() & " - Fehlerzeile: " & zeile)
                         ' Finally also runs after a clean read, so every file adds an
                         ' 'Einlesefehler' entry, and zeile is Nothing in that case. A failing line
-                        ' ends only the current file; the next file is still read. debugLog is not
-                        ' cleared here, so each call hands the whole list to log_debug again.
+                        ' ends only the current file; the next file is still read. debugLog is
+                        ' cleared once written, so no entry is written twice.
                         Call log_debug(pfad_ordner_config & "\debug.log", mod_variablen.debugLog)
+                        mod_variablen.debugLog.Clear()
 
                     End Try
                 End Using
@@ -523,6 +524,7 @@ Module mod_system
                         ' Abschlussarbeiten
                         mod_variablen.debugLog.Add("Einlesefehler: " & datei.ToString() & " - Fehlerzeile: " & zeile)
                         Call log_debug(pfad_ordner_config & "\debug.log", mod_variablen.debugLog)
+                        mod_variablen.debugLog.Clear()
                     End Try
                 End Using
             Next
@@ -659,6 +661,7 @@ Module mod_system
                         ' Abschlussarbeiten
                         mod_variablen.debugLog.Add("Einlesefehler: " & datei.ToString() & " - Fehlerzeile: " & zeile)
                         Call log_debug(pfad_ordner_config & "\debug.log", mod_variablen.debugLog)
+                        mod_variablen.debugLog.Clear()
                     End Try
                 End Using
             Next
@@ -816,6 +819,7 @@ Module mod_system
                         ' Abschlussarbeiten
                         mod_variablen.debugLog.Add("Einlesefehler: " & datei.ToString() & " - Fehlerzeile: " & zeile)
                         Call log_debug(pfad_ordner_config & "\debug.log", mod_variablen.debugLog)
+                        mod_variablen.debugLog.Clear()
                     End Try
                 End Using
             Next
@@ -1214,10 +1218,9 @@ Module mod_system
 
         ' zeitstempel und foreach, um alle einträge rauszuschreiben
         For Each i As String In debugs
-            ' BinaryWriter.Write(String) puts a length prefix before each entry, so the file holds
-            ' those prefix bytes between the lines. The time stamp is the time of writing, in the
-            ' current culture's format, not the time the entry was made.
-            reader.Write(vbCrLf & Now.ToString & ":" & i)
+            ' Written as characters, so no length prefix comes between the lines. The time stamp is
+            ' the time of writing, in the current culture's format, not the time the entry was made.
+            reader.Write((vbCrLf & Now.ToString & ":" & i).ToCharArray)
         Next
 
         ' datei freigeben
