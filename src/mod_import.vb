@@ -244,6 +244,10 @@ Module mod_import
                             End If
 
                             statics = f_statics_add_static(byte_to_integer(id_byte_1, id_byte_2), längen, höhen, z_pos_block, statics)
+                            ' f_statics_add_static leaves the hue at 0, so the line's hue goes onto
+                            ' the new entry.
+                            statics(statics.Count - 1).data_6 = zusatz_1
+                            statics(statics.Count - 1).data_7 = zusatz_2
 
 
                         End If

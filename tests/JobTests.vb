@@ -114,7 +114,7 @@ Public Class JobTests
         File.WriteAllBytes(map, NeueKarte(1, 0))
         SchreibeStatics(statics, staidx, {({40, 30, 100, 0, 0}), ({50, 50, 101, 0, 0})})
         ' The blank line is passed over.
-        File.WriteAllLines(Path.Combine(ordner, "teil.mass"), {"<MAP>{0#0#3#2#251}", "", "<MAP>{1#1#4#0#7}", "<STATIC>{0#244#1#1#0#3#0#0}"})
+        File.WriteAllLines(Path.Combine(ordner, "teil.mass"), {"<MAP>{0#0#3#2#251}", "", "<MAP>{1#1#4#0#7}", "<STATIC>{0#244#1#1#0#3#2#1}"})
 
         import(NeuerWorker(), map, statics, staidx, Path.Combine(ordner, "teil.mass"), 40, 30, "", True, False)
 
@@ -123,7 +123,7 @@ Public Class JobTests
         Dim neu = LeseStatics(statics, staidx)
         Assert.Empty(StaticsBei(neu, 40, 30))
         Assert.Equal(101, StaticsBei(neu, 50, 50).Single()(2))
-        Assert.Equal({41, 30, &H1F4, 3}, StaticsBei(neu, 41, 30).Single().Take(4))
+        Assert.Equal({41, 30, &H1F4, 3, &H102}, StaticsBei(neu, 41, 30).Single())
         Assert.Equal(2, neu.Count)
 
         ' At the map's west and north edges the cleared zone starts at the edge.
