@@ -189,10 +189,9 @@ Module mod_system
                         mod_variablen.debugLog.Add("Einlesefehler: " & datei.ToString() & " - Fehlerzeile: " & zeile)
                         ' Finally also runs after a clean read, so every file adds an
                         ' 'Einlesefehler' entry, and zeile is Nothing in that case. A failing line
-                        ' ends only the current file; the next file is still read. debugLog is
-                        ' cleared once written, so no entry is written twice.
+                        ' ends only the current file; the next file is still read. log_debug
+                        ' clears debugLog once written, so no entry is written twice.
                         Call log_debug(pfad_ordner_config & "\debug.log", mod_variablen.debugLog)
-                        mod_variablen.debugLog.Clear()
 
                     End Try
                 End Using
@@ -524,7 +523,6 @@ Module mod_system
                         ' Abschlussarbeiten
                         mod_variablen.debugLog.Add("Einlesefehler: " & datei.ToString() & " - Fehlerzeile: " & zeile)
                         Call log_debug(pfad_ordner_config & "\debug.log", mod_variablen.debugLog)
-                        mod_variablen.debugLog.Clear()
                     End Try
                 End Using
             Next
@@ -661,7 +659,6 @@ Module mod_system
                         ' Abschlussarbeiten
                         mod_variablen.debugLog.Add("Einlesefehler: " & datei.ToString() & " - Fehlerzeile: " & zeile)
                         Call log_debug(pfad_ordner_config & "\debug.log", mod_variablen.debugLog)
-                        mod_variablen.debugLog.Clear()
                     End Try
                 End Using
             Next
@@ -819,7 +816,6 @@ Module mod_system
                         ' Abschlussarbeiten
                         mod_variablen.debugLog.Add("Einlesefehler: " & datei.ToString() & " - Fehlerzeile: " & zeile)
                         Call log_debug(pfad_ordner_config & "\debug.log", mod_variablen.debugLog)
-                        mod_variablen.debugLog.Clear()
                     End Try
                 End Using
             Next
@@ -1228,5 +1224,7 @@ Module mod_system
         mal.Close()
         mal.Dispose()
         reader.Dispose()
+        ' Written entries are dropped, so the next call does not write them again.
+        debugs.Clear()
     End Sub
 End Module
