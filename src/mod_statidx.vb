@@ -47,25 +47,23 @@ Module mod_statidx
             If Not statics_vorheriger_block = statics_aktueller_block Then
                 spos = statics_vorheriger_block * 12
 
-                ' The byte array names are swapped against their contents: the first holds the
-                ' start and the second the length.
-                position_laenge_byte = BitConverter.GetBytes(position_start)
-                position_start_byte = BitConverter.GetBytes(position_länge)
+                position_start_byte = BitConverter.GetBytes(position_start)
+                position_laenge_byte = BitConverter.GetBytes(position_länge)
 
-                staidx(spos + 0) = position_laenge_byte(0)
-                staidx(spos + 1) = position_laenge_byte(1)
-                staidx(spos + 2) = position_laenge_byte(2)
-                staidx(spos + 3) = position_laenge_byte(3)
+                staidx(spos + 0) = position_start_byte(0)
+                staidx(spos + 1) = position_start_byte(1)
+                staidx(spos + 2) = position_start_byte(2)
+                staidx(spos + 3) = position_start_byte(3)
 
-                staidx(spos + 4) = position_start_byte(0)
-                staidx(spos + 5) = position_start_byte(1)
-                staidx(spos + 6) = position_start_byte(2)
-                staidx(spos + 7) = position_start_byte(3)
+                staidx(spos + 4) = position_laenge_byte(0)
+                staidx(spos + 5) = position_laenge_byte(1)
+                staidx(spos + 6) = position_laenge_byte(2)
+                staidx(spos + 7) = position_laenge_byte(3)
 
-                staidx(spos + 8) = position_start_byte(0)
-                staidx(spos + 9) = position_start_byte(1)
-                staidx(spos + 10) = position_start_byte(2)
-                staidx(spos + 11) = position_start_byte(3)
+                staidx(spos + 8) = position_laenge_byte(0)
+                staidx(spos + 9) = position_laenge_byte(1)
+                staidx(spos + 10) = position_laenge_byte(2)
+                staidx(spos + 11) = position_laenge_byte(3)
 
                 ' Record offsets are consecutive, so the next block starts where this one ended.
                 position_start += position_länge
@@ -79,23 +77,23 @@ Module mod_statidx
         'for last block - must be set manualy
         spos = statics_aktueller_block * 12
 
-        position_laenge_byte = BitConverter.GetBytes(position_start)
-        position_start_byte = BitConverter.GetBytes(position_länge)
+        position_start_byte = BitConverter.GetBytes(position_start)
+        position_laenge_byte = BitConverter.GetBytes(position_länge)
 
-        staidx(spos + 0) = position_laenge_byte(0)
-        staidx(spos + 1) = position_laenge_byte(1)
-        staidx(spos + 2) = position_laenge_byte(2)
-        staidx(spos + 3) = position_laenge_byte(3)
+        staidx(spos + 0) = position_start_byte(0)
+        staidx(spos + 1) = position_start_byte(1)
+        staidx(spos + 2) = position_start_byte(2)
+        staidx(spos + 3) = position_start_byte(3)
 
-        staidx(spos + 4) = position_start_byte(0)
-        staidx(spos + 5) = position_start_byte(1)
-        staidx(spos + 6) = position_start_byte(2)
-        staidx(spos + 7) = position_start_byte(3)
+        staidx(spos + 4) = position_laenge_byte(0)
+        staidx(spos + 5) = position_laenge_byte(1)
+        staidx(spos + 6) = position_laenge_byte(2)
+        staidx(spos + 7) = position_laenge_byte(3)
 
-        staidx(spos + 8) = position_start_byte(0)
-        staidx(spos + 9) = position_start_byte(1)
-        staidx(spos + 10) = position_start_byte(2)
-        staidx(spos + 11) = position_start_byte(3)
+        staidx(spos + 8) = position_laenge_byte(0)
+        staidx(spos + 9) = position_laenge_byte(1)
+        staidx(spos + 10) = position_laenge_byte(2)
+        staidx(spos + 11) = position_laenge_byte(3)
 
         Return staidx
     End Function
