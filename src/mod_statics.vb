@@ -52,7 +52,7 @@ Module mod_statics
 
         ' Each 12-byte index entry is one block, so i - 1 is the block number stored on each
         ' record.
-        For i As Integer = 1 To staidx.Length / 12
+        For i As Integer = 1 To staidx.Length / StaticBlocklänge
             länge = staidx_get_länge(i - 1, staidx)
             If länge > 0 Then
                 start = staidx_get_start(i - 1, staidx)

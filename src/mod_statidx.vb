@@ -9,7 +9,7 @@ Module mod_statidx
         BR.BaseStream.Position = 0
         ' Reads 12 bytes per block; a shorter file yields a shorter array, and load_statics then
         ' only walks the entries present.
-        byte_array_staidx.AddRange(BR.ReadBytes(map_breite * map_hoehe * 12))
+        byte_array_staidx.AddRange(BR.ReadBytes(map_breite * map_hoehe * StaticBlocklänge))
         BR.Close()
         FS_IN.Close()
 
@@ -31,7 +31,7 @@ Module mod_statidx
         Dim erster_durchlauf As Boolean = True
         ' Blocks without records keep an all-zero entry, which staidx_get_länge reads as length 0
         ' and load_statics skips.
-        Dim staidx(map_breite * map_hoehe * 12 - 1) As Byte
+        Dim staidx(map_breite * map_hoehe * StaticBlocklänge - 1) As Byte
 
         worker.ReportProgress(99)
         For Each class_statics_imRam As class_statics_imRam In statics_imRam
@@ -45,7 +45,7 @@ Module mod_statidx
             ' Worked example: if block 5 holds 3 records starting at byte 21, entry bytes 60 to 63
             ' get 21 and bytes 64 to 71 get 21 twice.
             If Not statics_vorheriger_block = statics_aktueller_block Then
-                spos = statics_vorheriger_block * 12
+                spos = statics_vorheriger_block * StaticBlocklänge
 
                 position_start_byte = BitConverter.GetBytes(position_start)
                 position_laenge_byte = BitConverter.GetBytes(position_länge)
@@ -75,7 +75,7 @@ Module mod_statidx
             worker.ReportProgress((prozent((position_start / 7), statics_imRam.Count)) + 1001)
         Next
         'for last block - must be set manualy
-        spos = statics_aktueller_block * 12
+        spos = statics_aktueller_block * StaticBlocklänge
 
         position_start_byte = BitConverter.GetBytes(position_start)
         position_laenge_byte = BitConverter.GetBytes(position_länge)
@@ -122,7 +122,7 @@ Module mod_statidx
         ' previous block ended. The loop walks back towards block 0 and adds up the lengths on the
         ' way, so a long run of unset entries does not nest one call per block.
         Do
-            pos = (block * 12) + 0
+            pos = (block * StaticBlocklänge) + 0
             data_0 = staidx(pos + 0)
             data_1 = staidx(pos + 1)
             data_2 = staidx(pos + 2)
@@ -143,7 +143,7 @@ Module mod_statidx
         Dim data_1 As Byte
         Dim data_2 As Byte
         Dim data_3 As Byte
-        pos = (block * 12) + 4
+        pos = (block * StaticBlocklänge) + 4
         data_0 = staidx(pos + 0)
         data_1 = staidx(pos + 1)
         data_2 = staidx(pos + 2)
