@@ -103,8 +103,8 @@ Module mod_statics
         Dim block As Integer = get_block(pos_x, pos_y)
         Dim speicherzelle As Integer = get_speicherzelle(block, pos_x, pos_y)
         ' Worked example: block 10, cell 659 gives 659 Mod 8 = 3 and Int((659 - 640) / 8) = 2.
-        Dim data_4 As Byte = (speicherzelle Mod 8)
-        Dim data_3 As Byte = Int(((speicherzelle - (block * 64)) / 8))
+        Dim data_3 As Byte = (speicherzelle Mod 8)
+        Dim data_4 As Byte = Int(((speicherzelle - (block * 64)) / 8))
         ' Only the lowest byte of the height is kept on little-endian Windows.
         Dim data_5_array As Byte() = BitConverter.GetBytes(pos_z)
         Dim data_5 As Byte = data_5_array(0)
@@ -113,7 +113,7 @@ Module mod_statics
         Dim TileID_array As Byte() = BitConverter.GetBytes(CInt(TileID))
         Dim data_1 As Byte = TileID_array(0)
         Dim data_2 As Byte = TileID_array(1)
-        statics.Add(New class_statics_imRam(block, data_1, data_2, data_4, data_3, data_5, 0, 0))
+        statics.Add(New class_statics_imRam(block, data_1, data_2, data_3, data_4, data_5, 0, 0))
         Return statics
     End Function
 
