@@ -122,9 +122,9 @@ Module read_bitmap
                 y = f_get_y_zu_pixel(farbpos) 'Position der zelle in Pixel
                 Dim block As Integer = get_block(x, y)
                 Dim zelle As Integer = get_zelle(x, y)
-                Dim rar As Integer = (block * blocklänge)
+                Dim adresse_block As Integer = (block * blocklänge)
                 ' Each cell takes 3 bytes: two for the texture ID and one for z.
-                bytepos = rar + (zelle * 3) + 4
+                bytepos = adresse_block + (zelle * 3) + 4
                 eKarte(bytepos) = b_1Byte1
                 eKarte(bytepos + 1) = b_1Byte2
                 eKarte(bytepos + 2) = b_2Byte1
@@ -151,21 +151,21 @@ Module read_bitmap
 
     Sub bmp_to_map_erzeuge_übergänge(ByVal sender As Object, ByRef Karte As Byte(), ByRef statics As List(Of class_statics_imRam), ByRef karte_küste_static_übersicht As Boolean(,), ByVal pfad_config_ordner As String, Optional ByVal karte_neu As Boolean(,) = Nothing) 'Übergänge einfügen 
 
-        Dim i, a, floca As Integer
+        Dim i, a, y As Integer
         Dim bytearry As Byte()
 
         Dim worker As System.ComponentModel.BackgroundWorker = sender
         Dim ID_1, ID_2, ID_3, ID_4, ID_5, ID_6, ID_7, ID_8, tileID As Short
         Dim übergänge(anzahl_texturen, anzahl_texturen, 3) As String
-        Dim meere(anzahl_texturen, anzahl_texturen) As Boolean
-        Dim bolrand(anzahl_texturen, 3) As String
+        Dim itemgruppen(anzahl_texturen, anzahl_texturen) As Boolean
+        Dim küsten(anzahl_texturen, 3) As String
         Dim Meere_ID(anzahl_texturen, 3) As String
         Dim Meere_Texturen(anzahl_texturen, anzahl_texturen) As String
         ' Eight 0/1 dimensions, one per neighbour N, NE, E, SE, S, SW, W, NW, say whether that
         ' neighbour is in the same group. The last index picks form row, form column, target,
         ' height, quality and the two coast form values.
-        Dim übervar(1, 1, 1, 1, 1, 1, 1, 1, 6) As Integer
-        Dim meere_büro(anzahl_texturen) As Boolean
+        Dim übergangsmatrix(1, 1, 1, 1, 1, 1, 1, 1, 6) As Integer
+        Dim inland_küsten(anzahl_texturen) As Boolean
         Dim meere_Gruppe(anzahl_texturen, anzahl_texturen) As Boolean
         Dim fortschritt_alt As Integer = 0
         Dim array_Form(1, 10) As Integer
@@ -173,10 +173,10 @@ Module read_bitmap
 
         worker.ReportProgress(5012)
 
-        import_makemap(pfad_config_ordner, übergänge, meere, bolrand, Meere_ID, übervar, meere_büro, meere_Gruppe) 'nur einmal muss reichen
+        import_makemap(pfad_config_ordner, übergänge, itemgruppen, küsten, Meere_ID, übergangsmatrix, inland_küsten, meere_Gruppe) 'nur einmal muss reichen
         'liest jede zelle aus und sucht die kombination
 
-        For floca = 0 To map_hoehe * 8 - 1
+        For y = 0 To map_hoehe * 8 - 1
             For x = 0 To map_breite * 8 - 1
                 Dim geändert As Boolean = False
                 ' Without karte_neu, as from the import, every cell counts as changed.
@@ -185,26 +185,26 @@ Module read_bitmap
                 Else
                     ' A cell is recalculated if it, or its east, south or south-east neighbour,
                     ' was written from the bitmap.
-                    geändert = karte_neu(x, floca)
+                    geändert = karte_neu(x, y)
                     If geändert = False Then
                         If x + 1 <= map_breite * 8 - 1 Then
-                            geändert = karte_neu(x + 1, floca)
+                            geändert = karte_neu(x + 1, y)
                             If geändert = False Then
-                                If floca + 1 <= map_hoehe * 8 - 1 Then
-                                    geändert = karte_neu(x, floca + 1)
+                                If y + 1 <= map_hoehe * 8 - 1 Then
+                                    geändert = karte_neu(x, y + 1)
                                 End If
                                 If geändert = False Then
-                                    ' floca+1 can equal map_hoehe*8 here. It stays in range only
+                                    ' y+1 can equal map_hoehe*8 here. It stays in range only
                                     ' because karte_neu was declared with one extra row and
                                     ' column.
-                                    geändert = karte_neu(x + 1, floca + 1)
+                                    geändert = karte_neu(x + 1, y + 1)
                                 End If
                             End If
                         End If
                     End If
                 End If
                 If geändert = True Then
-                    i = f_map_get_index(x, floca) 'Karte position als Index
+                    i = f_map_get_index(x, y) 'Karte position als Index
                     tileID = f_map_get_tileid(i, Karte) 'so wird für jede Kachel die Nachbarskachel ausgelesen...
 
                     If tileID > 0 Then 'tileID reicht - ist für jede textur anders
@@ -212,19 +212,19 @@ Module read_bitmap
                         ' Neighbours are numbered clockwise from north (1) to north-west (8),
                         ' matching f_form_zu_mod_x and f_form_zu_mod_y. Positions off the map read
                         ' as 0.
-                        ID_1 = f_map_get_tileID_Nachbar(Karte, x + 0, floca - 1) 'norden
-                        ID_2 = f_map_get_tileID_Nachbar(Karte, x + 1, floca - 1) 'nordosten
-                        ID_3 = f_map_get_tileID_Nachbar(Karte, x + 1, floca + 0) 'osten
-                        ID_4 = f_map_get_tileID_Nachbar(Karte, x + 1, floca + 1) 'südosten
-                        ID_5 = f_map_get_tileID_Nachbar(Karte, x + 0, floca + 1) 'süden
-                        ID_6 = f_map_get_tileID_Nachbar(Karte, x - 1, floca + 1)
-                        ID_7 = f_map_get_tileID_Nachbar(Karte, x - 1, floca + 0)
-                        ID_8 = f_map_get_tileID_Nachbar(Karte, x - 1, floca - 1) 'nordwesten
+                        ID_1 = f_map_get_tileID_Nachbar(Karte, x + 0, y - 1) 'norden
+                        ID_2 = f_map_get_tileID_Nachbar(Karte, x + 1, y - 1) 'nordosten
+                        ID_3 = f_map_get_tileID_Nachbar(Karte, x + 1, y + 0) 'osten
+                        ID_4 = f_map_get_tileID_Nachbar(Karte, x + 1, y + 1) 'südosten
+                        ID_5 = f_map_get_tileID_Nachbar(Karte, x + 0, y + 1) 'süden
+                        ID_6 = f_map_get_tileID_Nachbar(Karte, x - 1, y + 1)
+                        ID_7 = f_map_get_tileID_Nachbar(Karte, x - 1, y + 0)
+                        ID_8 = f_map_get_tileID_Nachbar(Karte, x - 1, y - 1) 'nordwesten
 
-                        If meere_büro(tileID) = True Then
-                            array_Form = f_map_übergänge_get_form(übervar, meere_Gruppe, tileID, ID_1, ID_2, ID_3, ID_4, ID_5, ID_6, ID_7, ID_8, True) 'Suche nach Form orientiert am rand
+                        If inland_küsten(tileID) = True Then
+                            array_Form = f_map_übergänge_get_form(übergangsmatrix, meere_Gruppe, tileID, ID_1, ID_2, ID_3, ID_4, ID_5, ID_6, ID_7, ID_8, True) 'Suche nach Form orientiert am rand
                         Else
-                            array_Form = f_map_übergänge_get_form(übervar, meere, tileID, ID_1, ID_2, ID_3, ID_4, ID_5, ID_6, ID_7, ID_8) 'Suche nach Form
+                            array_Form = f_map_übergänge_get_form(übergangsmatrix, itemgruppen, tileID, ID_1, ID_2, ID_3, ID_4, ID_5, ID_6, ID_7, ID_8) 'Suche nach Form
                         End If
                         ' Form column 0 or 9 means no transition, so the tile keeps its texture.
                         If array_Form(0, 1) <> 0 And array_Form(0, 1) <> 9 Then
@@ -240,12 +240,12 @@ Module read_bitmap
                             End If
                         End If
                         If var_log_debug Then
-                            If x < 35 And floca < 35 Then
+                            If x < 35 And y < 35 Then
                                 If array_Form(0, 1) <> 0 Then
-                                    If meere_büro(tileID) = True Then
-                                        debugLog.Add(x & "." & floca & "->" & f_ggruppe(meere_Gruppe, tileID, ID_1) & f_ggruppe(meere_Gruppe, tileID, ID_2) & f_ggruppe(meere_Gruppe, tileID, ID_3) & f_ggruppe(meere_Gruppe, tileID, ID_4) & f_ggruppe(meere_Gruppe, tileID, ID_5) & f_ggruppe(meere_Gruppe, tileID, ID_6) & f_ggruppe(meere_Gruppe, tileID, ID_7) & f_ggruppe(meere_Gruppe, tileID, ID_8) & ":" & array_Form(0, 0).ToString & "-" & array_Form(0, 1).ToString & "--" & array_Form(1, 2).ToString & " IC")
+                                    If inland_küsten(tileID) = True Then
+                                        debugLog.Add(x & "." & y & "->" & f_ggruppe(meere_Gruppe, tileID, ID_1) & f_ggruppe(meere_Gruppe, tileID, ID_2) & f_ggruppe(meere_Gruppe, tileID, ID_3) & f_ggruppe(meere_Gruppe, tileID, ID_4) & f_ggruppe(meere_Gruppe, tileID, ID_5) & f_ggruppe(meere_Gruppe, tileID, ID_6) & f_ggruppe(meere_Gruppe, tileID, ID_7) & f_ggruppe(meere_Gruppe, tileID, ID_8) & ":" & array_Form(0, 0).ToString & "-" & array_Form(0, 1).ToString & "--" & array_Form(1, 2).ToString & " IC")
                                     Else
-                                        debugLog.Add(x & "." & floca & "->" & f_ggruppe(meere, tileID, ID_1) & f_ggruppe(meere, tileID, ID_2) & f_ggruppe(meere, tileID, ID_3) & f_ggruppe(meere, tileID, ID_4) & f_ggruppe(meere, tileID, ID_5) & f_ggruppe(meere, tileID, ID_6) & f_ggruppe(meere, tileID, ID_7) & f_ggruppe(meere, tileID, ID_8) & ":" & array_Form(0, 0).ToString & "-" & array_Form(0, 1).ToString & "--" & array_Form(1, 2).ToString)
+                                        debugLog.Add(x & "." & y & "->" & f_ggruppe(itemgruppen, tileID, ID_1) & f_ggruppe(itemgruppen, tileID, ID_2) & f_ggruppe(itemgruppen, tileID, ID_3) & f_ggruppe(itemgruppen, tileID, ID_4) & f_ggruppe(itemgruppen, tileID, ID_5) & f_ggruppe(itemgruppen, tileID, ID_6) & f_ggruppe(itemgruppen, tileID, ID_7) & f_ggruppe(itemgruppen, tileID, ID_8) & ":" & array_Form(0, 0).ToString & "-" & array_Form(0, 1).ToString & "--" & array_Form(1, 2).ToString)
                                     End If
 
                                 End If
@@ -254,7 +254,7 @@ Module read_bitmap
 
                         'und am rand sind einfach nur andere suchparameter und keine directaddressierung wie im original
                         'Küste Statics einfügen
-                        If (f_tile_ist_meer(Meere_ID, tileID) And Not (f_get_von_wasser_umgeben(Meere_ID, ID_1, ID_2, ID_3, ID_4, ID_5, ID_6, ID_7, ID_8)) And (x > 2) And (x < map_breite * 8 - 2) And (floca > 2) And (floca < map_hoehe * 8 - 2)) Then
+                        If (f_tile_ist_meer(Meere_ID, tileID) And Not (f_get_von_wasser_umgeben(Meere_ID, ID_1, ID_2, ID_3, ID_4, ID_5, ID_6, ID_7, ID_8)) And (x > 2) And (x < map_breite * 8 - 2) And (y > 2) And (y < map_hoehe * 8 - 2)) Then
                             ' Reached only for sea tiles not fully surrounded by sea and at least
                             ' three cells inside the map edge. With x at most width*8-3, the +2
                             ' offsets of the cliff programs and of delta still land on the map.
@@ -263,19 +263,19 @@ Module read_bitmap
                             ' overview. It returns the offset where the main coast static goes:
                             ' (2,0) for programs 1-3, (0,2) for 4-6, (2,2) for 7-10 and (0,0)
                             ' otherwise.
-                            delta = f_cliff_programm(statics, bolrand, Meere_ID, karte_küste_static_übersicht, array_Form(1, 2), x, floca, tileID)
+                            delta = f_cliff_programm(statics, küsten, Meere_ID, karte_küste_static_übersicht, array_Form(1, 2), x, y, tileID)
                             ' The overview allows one coast static per cell. A cell already taken
                             ' is only overwritten when the matrix quality is 3, and then the
                             ' existing statics at that spot are deleted first.
-                            If karte_küste_static_übersicht(x + delta(0, 0), floca + delta(0, 1)) = False Then
-                                statics = f_map_küste_static_setzen(statics, bolrand, x + delta(0, 0), floca + delta(0, 1), tileID, array_Form(0, 0), array_Form(0, 1))
-                                karte_küste_static_übersicht(x + delta(0, 0), floca + delta(0, 1)) = True
+                            If karte_küste_static_übersicht(x + delta(0, 0), y + delta(0, 1)) = False Then
+                                statics = f_map_küste_static_setzen(statics, küsten, x + delta(0, 0), y + delta(0, 1), tileID, array_Form(0, 0), array_Form(0, 1))
+                                karte_küste_static_übersicht(x + delta(0, 0), y + delta(0, 1)) = True
                             ElseIf array_Form(1, 2) = 3 Then 'hier als versuch 3 als von Hand größten regionalen Fehler unter verwendung auszugleichen
                                 Dim xP, yP As Integer
                                 xP = x + delta(0, 0)
-                                yP = floca + delta(0, 1)
+                                yP = y + delta(0, 1)
                                 statics = delete_statics(get_block(xP, yP), get_offset_x(xP, yP), get_offset_y(xP, yP), statics)
-                                statics = f_map_küste_static_setzen(statics, bolrand, xP, yP, tileID, array_Form(0, 0), array_Form(0, 1))
+                                statics = f_map_küste_static_setzen(statics, küsten, xP, yP, tileID, array_Form(0, 0), array_Form(0, 1))
                             End If
 
                             ' The z byte is the low byte of the Integer, so -15 is stored as 241
@@ -291,8 +291,8 @@ Module read_bitmap
 
                         ' Progress is only reported from cells that are processed, so it can jump
                         ' when large areas are unchanged.
-                        If Int(floca / (map_hoehe * 8) * 100) > fortschritt_alt Then
-                            fortschritt_alt = Int(floca / (map_hoehe * 8) * 100)
+                        If Int(y / (map_hoehe * 8) * 100) > fortschritt_alt Then
+                            fortschritt_alt = Int(y / (map_hoehe * 8) * 100)
                             worker.ReportProgress(fortschritt_alt + 1001)
                         End If
                     End If
@@ -323,14 +323,14 @@ Module read_bitmap
 
         For x = 0 To map_breite * 8 - 1
             Dim fortschrittindex As Integer = 0
-            For floca = 0 To map_hoehe * 8 - 1
+            For y = 0 To map_hoehe * 8 - 1
                 ' zuerst textur - aber wenn meer dann ist es eh schon gesetz ->nach unten schauen
-                index = f_map_get_index(x, floca)
+                index = f_map_get_index(x, y)
                 ID = f_map_get_tileid(index, karte)
                 If ID > 0 Then
                     If f_istInGruppe(ballungsraum, ID, 0) = True Then 'so kann jede Textur im Ballungsraum sein
                         'jetzt muss nach unten nach weiteren textur im ballungsraum gesucht werden
-                        Dim pos_y As Integer = floca 'y position der Ersten merken
+                        Dim pos_y As Integer = y 'y position der Ersten merken
                         Dim ballung_y As Integer = 0 'ballungsraumgröße
                         'höhe wie groß - mit jetziger zurseit einsortieren
                         Dim ID_2 As Integer = f_map_get_tileid(f_map_get_index(x, pos_y + ballung_y), karte)
@@ -372,12 +372,12 @@ Module read_bitmap
                         End If
                         ' Changing the loop variable skips the rest of the run. The For step then
                         ' moves on to the first cell after it.
-                        floca += (hoehenstufe - 1)
+                        y += (hoehenstufe - 1)
                     End If
 
                 End If
-                If Int(floca / (map_hoehe * 8) * 100) > fortschrittindex Then
-                    fortschrittindex = Int(floca / (map_hoehe * 8) * 100)
+                If Int(y / (map_hoehe * 8) * 100) > fortschrittindex Then
+                    fortschrittindex = Int(y / (map_hoehe * 8) * 100)
                     worker.ReportProgress(fortschrittindex + 1001)
                 End If
             Next
@@ -390,20 +390,20 @@ Module read_bitmap
         worker.ReportProgress(5011)
         A = 0
         '2 durchgang
-        For floca = 0 To map_hoehe * 8 - 1
+        For y = 0 To map_hoehe * 8 - 1
             Dim fortschrittindex As Integer = 0
             For x = 0 To map_breite * 8 - 1
-                index = f_map_get_index(x, floca)
+                index = f_map_get_index(x, y)
                 ID = f_map_get_tileid(index, karte)
                 If ID > 0 Then
                     If f_istInGruppe(ballungsraum, ID, 0) = True Then 'so kann jede Textur im Ballungsraum sein
                         Dim pos_x As Integer = x 'x position der Ersten merken
                         Dim ballung_x As Integer = 0 'ballungsraumgröße
                         'höhe wie groß - mit jetziger zurseit einsortieren
-                        Dim ID_2 As Integer = f_map_get_tileid(f_map_get_index(pos_x + ballung_x, floca), karte)
+                        Dim ID_2 As Integer = f_map_get_tileid(f_map_get_index(pos_x + ballung_x, y), karte)
                         Do While (f_ggruppe(gruppe, ID, ID_2) And (pos_x + ballung_x < map_breite * 8))
                             ballung_x += 1
-                            ID_2 = f_map_get_tileid(f_map_get_index(pos_x + ballung_x, floca), karte)
+                            ID_2 = f_map_get_tileid(f_map_get_index(pos_x + ballung_x, y), karte)
                         Loop
                         hoehenstufe = ballung_x
                         Dim hoehenmitte As Integer = CInt(hoehenstufe / 2)
@@ -413,11 +413,11 @@ Module read_bitmap
                             For u = 0 To hoehenstufe - 1
                                 ' Only cells shaped by the vertical pass are changed, so a run
                                 ' that exists only horizontally gets no height.
-                                If karte_ersatz(pos_x + u, floca) Then 'deswegen bereich hat schon geläden gesetzt
+                                If karte_ersatz(pos_x + u, y) Then 'deswegen bereich hat schon geläden gesetzt
                                     Dim mittelx As Double = Math.Abs(hoehenstufe / 2 - u)
                                     Dim mittel As Integer = CInt(Math.Round(hoehenstufe / 2 - mittelx + 0.4))
                                     ersatz = get_ersatz_id_int(ballungsraum, ID, mittel + 1, 1)
-                                    ersatzposition = f_map_get_index(pos_x + u, floca)
+                                    ersatzposition = f_map_get_index(pos_x + u, y)
                                     bytevar = System.BitConverter.GetBytes(ersatz)
                                     ' The z bytes are compared as unsigned values 0-255, so a
                                     ' stored negative height such as -5 (251) counts as higher
@@ -443,8 +443,8 @@ Module read_bitmap
                     worker.ReportProgress(fortschrittindex + 1001)
                 End If
             Next
-            If Int(floca / (map_hoehe * 8) * 50 + 50) > A Then
-                A = Int(floca / (map_hoehe * 8) * 50 + 50)
+            If Int(y / (map_hoehe * 8) * 50 + 50) > A Then
+                A = Int(y / (map_hoehe * 8) * 50 + 50)
                 worker.ReportProgress(A)
             End If
         Next
@@ -457,7 +457,7 @@ Module read_bitmap
         Dim anzahl As Integer
         Dim Statics_ersatz(anzahl_items) As String
         Dim static_id As Integer
-        Dim z As Integer
+        Dim ersatz_static As Integer
         Dim Statics_HÖHE As Integer
         Dim bytevar() As Byte
         Dim ID As Short
@@ -474,13 +474,13 @@ Module read_bitmap
         'Karte ersetzen 
         For x = 0 To map_breite * 8 - 1
             Dim fortschrittindex As Integer = 0
-            For c = 0 To map_hoehe * 8 - 1
-                i = f_map_get_index(x, c)
+            For y = 0 To map_hoehe * 8 - 1
+                i = f_map_get_index(x, y)
                 ID = f_map_get_tileid(i, karte)
                 If ID > 0 Then
-                    ' The height and static ID come back through the z and Statics_HÖHE arguments.
-                    ' -999 means no height is set.
-                    static_id = get_ersatz_id(Terrain_Ersatz, ID, Statics_HÖHE, z)
+                    ' The height and static ID come back through the Statics_HÖHE and ersatz_static
+                    ' arguments. -999 means no height is set.
+                    static_id = get_ersatz_id(Terrain_Ersatz, ID, Statics_HÖHE, ersatz_static)
                     If static_id > 0 Then
                         bytevar = BitConverter.GetBytes(static_id)
                         karte(i + 0) = bytevar(0)
@@ -492,10 +492,10 @@ Module read_bitmap
                             bytevar = BitConverter.GetBytes(Statics_HÖHE)
                             karte(i + 2) = bytevar(0)
                         End If
-                        If z > 0 Then
+                        If ersatz_static > 0 Then
                             'statics einsetzen
-                            If karte_küste_static_übersicht(x, c) = False Then
-                                f_statics_add_static(z, x, c, z_alt, Statics)
+                            If karte_küste_static_übersicht(x, y) = False Then
+                                f_statics_add_static(ersatz_static, x, y, z_alt, Statics)
                             End If
                         End If
                     End If
@@ -503,10 +503,10 @@ Module read_bitmap
                 ' Reset after every cell so a rule's height or static does not carry over to the
                 ' next cell.
                 Statics_HÖHE = -999
-                z = 0
+                ersatz_static = 0
                 z_alt = 0
-                If Int(c / (map_hoehe * 8) * 100) > fortschrittindex Then
-                    fortschrittindex = Int(c / (map_hoehe * 8) * 100 + 0)
+                If Int(y / (map_hoehe * 8) * 100) > fortschrittindex Then
+                    fortschrittindex = Int(y / (map_hoehe * 8) * 100 + 0)
                     worker.ReportProgress(fortschrittindex + 1001)
                 End If
             Next
@@ -523,7 +523,7 @@ Module read_bitmap
         For Each z2 In Statics
             ' The ID is read from data_1/data_2, low byte first. The replacement is written back
             ' the same way, and a given height goes into data_5.
-            static_id = get_ersatz_id(Statics_ersatz, byte_to_integer(z2.data_1, z2.data_2), Statics_HÖHE, z)
+            static_id = get_ersatz_id(Statics_ersatz, byte_to_integer(z2.data_1, z2.data_2), Statics_HÖHE, ersatz_static)
             If static_id > 0 Then
                 bytevar = BitConverter.GetBytes(static_id)
                 z2.data_1 = bytevar(0)
@@ -595,8 +595,8 @@ Module read_bitmap
         If pos_x <= (map_breite * 8 - 1) And pos_y <= (map_hoehe * 8 - 1) And pos_x >= 0 And pos_y >= 0 Then
             Dim block As Integer = get_block(pos_x, pos_y)
             Dim zelle As Integer = get_zelle(pos_x, pos_y)
-            Dim rar As Integer = (block * blocklänge)
-            pos = rar + (zelle * 3) + 4
+            Dim adresse_block As Integer = (block * blocklänge)
+            pos = adresse_block + (zelle * 3) + 4
             byte1 = Karte(pos + 0)
             byte2 = Karte(pos + 1)
             Return byte_to_integer(byte1, byte2)
