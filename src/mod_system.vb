@@ -34,7 +34,7 @@ Module mod_system
         Dim temp_y As String
         Dim anzahl_operationen As Integer
         Dim ersätzung As List(Of String)
-        Dim serstzungz As List(Of String)
+        Dim z_ersätzung As List(Of String)
         Dim info_datei As DirectoryInfo
 
         If Not pfad_ordner_config = "" Then
@@ -42,7 +42,7 @@ Module mod_system
 
             ersätzung = New List(Of String)
             ' Aliases live per list: a '#' name defined under {MAP} is not found under {ZMAP}.
-            serstzungz = New List(Of String)
+            z_ersätzung = New List(Of String)
 
             mydetect = 0
 
@@ -53,9 +53,9 @@ Module mod_system
             ' across files can vary.
             For Each file In info_datei.GetFiles("*.eri")
                 Dim datei As String = file.FullName
-                Using mal As System.IO.StreamReader = New System.IO.StreamReader(datei)
+                Using datei_leser As System.IO.StreamReader = New System.IO.StreamReader(datei)
                     Try
-                        zeile = mal.ReadLine
+                        zeile = datei_leser.ReadLine
 
                         ' einlesen
                         While Not zeile Is Nothing
@@ -155,9 +155,9 @@ Module mod_system
                                         ' wirkt auf listen
                                         If text.Length > 1 Then
                                             If StrComp(text.Substring(1, 1), "#", CompareMethod.Text) = 0 Then
-                                                For textid = 1 To (serstzungz.Count / 2)
-                                                    If StrComp(serstzungz(((textid - 1) * 2)), text, CompareMethod.Text) = 0 Then
-                                                        text = serstzungz(((textid - 1) * 2) + 1)
+                                                For textid = 1 To (z_ersätzung.Count / 2)
+                                                    If StrComp(z_ersätzung(((textid - 1) * 2)), text, CompareMethod.Text) = 0 Then
+                                                        text = z_ersätzung(((textid - 1) * 2) + 1)
                                                     End If
                                                 Next
                                             End If
@@ -165,22 +165,22 @@ Module mod_system
 
                                         If wert.Length > 1 Then
                                             If StrComp(wert.Substring(1, 1), "#", CompareMethod.Text) = 0 Then
-                                                For textid = 1 To (serstzungz.Count / 2)
-                                                    If StrComp(serstzungz(((textid - 1) * 2)), wert, CompareMethod.Text) = 0 Then
-                                                        wert = serstzungz(((textid - 1) * 2) + 1)
+                                                For textid = 1 To (z_ersätzung.Count / 2)
+                                                    If StrComp(z_ersätzung(((textid - 1) * 2)), wert, CompareMethod.Text) = 0 Then
+                                                        wert = z_ersätzung(((textid - 1) * 2) + 1)
                                                     End If
                                                 Next
                                             End If
                                         End If
 
-                                        serstzungz.Add(text)
-                                        serstzungz.Add(wert)
+                                        z_ersätzung.Add(text)
+                                        z_ersätzung.Add(wert)
                                     End If
                                 End If
                             End If
 
                             ' liest die nächste zeile ein
-                            zeile = mal.ReadLine
+                            zeile = datei_leser.ReadLine
                         End While
                     Catch ex As System.Exception
                         ' Fehler beim Einleasen!
@@ -218,13 +218,13 @@ Module mod_system
             Next
 
             ' teilt nach , so wie in der config aufgelistet
-            For anzahl_operationen = 1 To serstzungz.Count / 2
+            For anzahl_operationen = 1 To z_ersätzung.Count / 2
                 x = ((anzahl_operationen - 1) * 2)
 
-                For Each hilfe_string In serstzungz(x).Split(",")
+                For Each hilfe_string In z_ersätzung(x).Split(",")
                     If Not hilfe_string.IndexOf("#") > 0 Then
                         temp_x = CInt("&H" & hilfe_string)
-                        temp_y = serstzungz(x + 1)
+                        temp_y = z_ersätzung(x + 1)
 
                         mapz_ersatz(temp_x) = temp_y
                     End If
@@ -269,9 +269,9 @@ Module mod_system
             info_datei = New DirectoryInfo(pfad_ordner_config)
             For Each file In info_datei.GetFiles("*.eri")
                 Dim datei As String = file.FullName
-                Using mal As System.IO.StreamReader = New System.IO.StreamReader(datei)
+                Using datei_leser As System.IO.StreamReader = New System.IO.StreamReader(datei)
                     Try
-                        zeile = mal.ReadLine
+                        zeile = datei_leser.ReadLine
 
                         ' einlesen
                         While Not zeile Is Nothing
@@ -515,7 +515,7 @@ Module mod_system
                             End If
 
                             ' liest die nächste zeile ein
-                            zeile = mal.ReadLine
+                            zeile = datei_leser.ReadLine
                         End While
                     Catch ex As System.Exception
                         ' Fehler beim Einleasen!
@@ -562,9 +562,9 @@ Module mod_system
             info_datei = New DirectoryInfo(pfad_ordner_config)
             For Each file In info_datei.GetFiles("*.eri")
                 Dim datei As String = file.FullName
-                Using mal As System.IO.StreamReader = New System.IO.StreamReader(datei)
+                Using datei_leser As System.IO.StreamReader = New System.IO.StreamReader(datei)
                     Try
-                        zeile = mal.ReadLine
+                        zeile = datei_leser.ReadLine
 
                         ' einlesen
                         While Not zeile Is Nothing
@@ -651,7 +651,7 @@ Module mod_system
                             End If
 
                             ' liest die nächste zeile ein
-                            zeile = mal.ReadLine
+                            zeile = datei_leser.ReadLine
                         End While
                     Catch ex As System.Exception
                         ' Fehler beim Einleasen!
@@ -703,9 +703,9 @@ Module mod_system
             info_datei = New DirectoryInfo(pfad_ordner_config)
             For Each file In info_datei.GetFiles("*.eri")
                 Dim datei As String = file.FullName
-                Using mal As System.IO.StreamReader = New System.IO.StreamReader(datei)
+                Using datei_leser As System.IO.StreamReader = New System.IO.StreamReader(datei)
                     Try
-                        zeile = mal.ReadLine
+                        zeile = datei_leser.ReadLine
 
                         ' einlesen
                         While Not zeile Is Nothing
@@ -808,7 +808,7 @@ Module mod_system
                             End If
 
                             ' liest die nächste zeile ein
-                            zeile = mal.ReadLine
+                            zeile = datei_leser.ReadLine
                         End While
                     Catch ex As System.Exception
                         ' Fehler bei der Einleasung
@@ -1029,21 +1029,21 @@ Module mod_system
         Dim dateilänge As Integer
 
         ' lese den gesamten string ein
-        Dim mal As System.IO.StreamReader = New System.IO.StreamReader(datei)
+        Dim datei_leser As System.IO.StreamReader = New System.IO.StreamReader(datei)
 
         dateilänge = 0
 
-        zeile = mal.ReadLine
+        zeile = datei_leser.ReadLine
 
         While Not zeile Is Nothing
             ' es soll gezählt werden
             dateilänge = dateilänge + 1
 
-            zeile = mal.ReadLine
+            zeile = datei_leser.ReadLine
         End While
 
         ' datei schließen
-        mal.Close()
+        datei_leser.Close()
 
         Return dateilänge
     End Function
@@ -1193,37 +1193,37 @@ Module mod_system
 
     Sub write(ByVal pfad As String, ByVal daten() As Byte)
         ' schreibt die bytes in die datei
-        Dim mal As IO.FileStream = New IO.FileStream(pfad, IO.FileMode.Create)
-        Dim reader As IO.BinaryWriter
-        reader = New IO.BinaryWriter(mal)
+        Dim datei_streamer As IO.FileStream = New IO.FileStream(pfad, IO.FileMode.Create)
+        Dim writer As IO.BinaryWriter
+        writer = New IO.BinaryWriter(datei_streamer)
 
         ' lässt den cursor von anfang lesen
-        reader.BaseStream.Position = 0
+        writer.BaseStream.Position = 0
 
         ' schreibt die werte und schließt den cursor
-        reader.Write(daten)
-        reader.Close()
-        mal.Close()
+        writer.Write(daten)
+        writer.Close()
+        datei_streamer.Close()
     End Sub
 
     Sub log_debug(ByVal pfad As String, ByVal debugs As List(Of String))
         ' schreibt die debug-einträge in die datei
-        Dim mal As New IO.FileStream(pfad, IO.FileMode.Append)
-        Dim reader As IO.BinaryWriter
-        reader = New IO.BinaryWriter(mal)
+        Dim datei_streamer As New IO.FileStream(pfad, IO.FileMode.Append)
+        Dim writer As IO.BinaryWriter
+        writer = New IO.BinaryWriter(datei_streamer)
 
         ' zeitstempel und foreach, um alle einträge rauszuschreiben
         For Each i As String In debugs
             ' Written as characters, so no length prefix comes between the lines. The time stamp is
             ' the time of writing, in the current culture's format, not the time the entry was made.
-            reader.Write((vbCrLf & Now.ToString & ":" & i).ToCharArray)
+            writer.Write((vbCrLf & Now.ToString & ":" & i).ToCharArray)
         Next
 
         ' datei freigeben
-        reader.Close()
-        mal.Close()
-        mal.Dispose()
-        reader.Dispose()
+        writer.Close()
+        datei_streamer.Close()
+        datei_streamer.Dispose()
+        writer.Dispose()
         ' Written entries are dropped, so the next call does not write them again.
         debugs.Clear()
     End Sub
