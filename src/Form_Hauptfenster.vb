@@ -78,7 +78,7 @@ Public Class Form_Hauptfenster
         txt_log.Clear()
     End Sub
 
-    Private Sub btn_seek_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_export.Click
+    Private Sub btn_export_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_export.Click
         ' The argument selects which inputs are checked: 1 for export, 2 for import, 3 for map
         ' creation. If the check fails, nothing starts. While the worker is busy, the click does
         ' nothing, so RunWorkerAsync is never called on a running worker.

@@ -68,7 +68,7 @@ Module mod_import
     ''' empty. Objects that a rule adds go into regel_statics, not into statics.
     ''' </summary>
     Function import_mod_map(ByVal sender As Object, ByVal karte() As Byte, ByRef statics As List(Of class_statics_imRam), ByVal regel_statics As List(Of class_statics_imRam), ByRef karte_küste_static_übersicht As Boolean(,), ByVal pfad_input As String, ByVal x_von As Integer, ByVal y_von As Integer, ByRef x_bis As Integer, ByRef y_bis As Integer, ByVal pfad_ordner_config As String, Optional ByVal d_statics As Boolean = False) As Byte()
-        Dim kürzer As Integer = 0
+        Dim gelesene_zeilen As Integer = 0
         Dim dateilänge As Integer = import_ermittel_dateilänge(pfad_input)
         ' Upper bounds are inclusive, giving 4097 entries for cell ids and 16383 for object ids.
         Dim ersatz_id(4096) As String
@@ -90,7 +90,7 @@ Module mod_import
             Dim längen As Integer
             Dim höhen As Integer
             Dim pos As Integer
-            Dim bit_8 As Integer
+            Dim z_alt As Integer
             Dim prozent_z As Integer = 0
             Dim worker As ComponentModel.BackgroundWorker = sender
             auslesen = leseobjekt_karte_map.ReadLine
@@ -127,7 +127,7 @@ Module mod_import
                                 id_byte_1 = ausgabe(0)
                                 id_byte_2 = ausgabe(1)
                                 If z_pos_zelle > (-999) Then
-                                    bit_8 = karte(pos + 2)
+                                    z_alt = karte(pos + 2)
                                     ausgabe = BitConverter.GetBytes(z_pos_zelle)
                                     ' Only the low byte is kept. BitConverter is little-endian on
                                     ' Windows, so -5 becomes 251.
@@ -137,7 +137,7 @@ Module mod_import
                                     ' An object is added only where the overview has no entry for
                                     ' the cell.
                                     If karte_küste_static_übersicht(längen, höhen) = False Then
-                                        f_statics_add_static([static], längen, höhen, bit_8, regel_statics)
+                                        f_statics_add_static([static], längen, höhen, z_alt, regel_statics)
                                     End If
                                 End If
                             End If
@@ -159,11 +159,11 @@ Module mod_import
                         End If
                     End If
                 End If
-                kürzer += 1
+                gelesene_zeilen += 1
                 ' Progress is reported only when the whole percentage rises, so a pass makes at
                 ' most about 100 reports.
-                If Int(prozent(kürzer, dateilänge)) > prozent_z Then
-                    prozent_z = Int(prozent(kürzer, dateilänge))
+                If Int(prozent(gelesene_zeilen, dateilänge)) > prozent_z Then
+                    prozent_z = Int(prozent(gelesene_zeilen, dateilänge))
                     worker.ReportProgress(prozent_z)
                 End If
                 auslesen = leseobjekt_karte_map.ReadLine
@@ -177,7 +177,7 @@ Module mod_import
     ''' position. It uses the object replacement table, not the cell one.
     ''' </summary>
     Function import_mod_statics(ByVal sender As Object, ByRef statics As List(Of class_statics_imRam), ByRef karte_küste_static_übersicht As Boolean(,), ByVal pfad_input As String, ByVal x_von As Integer, ByVal y_von As Integer, ByVal pfad_ordner_config As String, Optional ByVal d_statics As Boolean = False) As List(Of class_statics_imRam)
-        Dim kürzer As Integer = 0
+        Dim gelesene_zeilen As Integer = 0
         Dim dateilänge As Integer = import_ermittel_dateilänge(pfad_input)
         Dim ersatz_id(4096) As String
         Dim ersatz_tile(16382) As String
@@ -255,9 +255,9 @@ Module mod_import
                     End If
                 End If
 
-                kürzer += 1
+                gelesene_zeilen += 1
                 ' Unlike the map pass, this pass reports progress for every line.
-                worker.ReportProgress(prozent(kürzer, dateilänge))
+                worker.ReportProgress(prozent(gelesene_zeilen, dateilänge))
                 auslesen = leseobjekt_karte_static.ReadLine
             Loop
         End Using
