@@ -3,7 +3,7 @@ Option Strict On
 Option Explicit On
 
 ''' <summary>
-''' Ordering uses only the mileage key built from data_3, data_4 and data_5; data_1, data_2, data_6
+''' Ordering uses only the sort key built from data_3, data_4 and data_5; data_1, data_2, data_6
 ''' and data_7 play no part.
 ''' </summary>
 Public Class class_statics
@@ -36,20 +36,20 @@ Public Class class_statics
     Public Function CompareTo(ByVal obj As Object) As Integer _
       Implements IComparable.CompareTo
 
-        Dim v_tachometer As Integer
-        Dim c_tachometer As Integer
+        Dim v_schlüssel As Integer
+        Dim c_schlüssel As Integer
 
         ' Throws InvalidCastException when obj is not a class_statics.
         Dim compareBlock As class_statics = DirectCast(obj, class_statics)
         ' Byte times the Integer 7 widens to Integer, so the sum cannot overflow a Byte. For
         ' example data_3=2, data_4=3, data_5=10 gives (2+21)*1000+10 = 23010. Different byte sets
         ' can give the same key and then compare equal.
-        v_tachometer = (data_3 + data_4 * 7) * 1000 + data_5
-        c_tachometer = (compareBlock.data_3 + compareBlock.data_4 * 7) * 1000 + compareBlock.data_5
+        v_schlüssel = (data_3 + data_4 * 7) * 1000 + data_5
+        c_schlüssel = (compareBlock.data_3 + compareBlock.data_4 * 7) * 1000 + compareBlock.data_5
 
-        If v_tachometer < c_tachometer Then
+        If v_schlüssel < c_schlüssel Then
             Return -1
-        ElseIf v_tachometer > c_tachometer Then
+        ElseIf v_schlüssel > c_schlüssel Then
             Return 1
         Else
             Return 0

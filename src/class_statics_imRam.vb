@@ -3,7 +3,7 @@ Option Strict On
 Option Explicit On
 
 ''' <summary>
-''' CompareTo sorts by block, then by the mileage key. Equals and static_comparer look only at
+''' CompareTo sorts by block, then by the sort key. Equals and static_comparer look only at
 ''' block, data_3 and data_4, so they ignore data_5.
 ''' </summary>
 Public Class class_statics_imRam
@@ -53,19 +53,19 @@ Public Class class_statics_imRam
 
     Public Function CompareTo(ByVal obj As Object) As Integer _
       Implements IComparable.CompareTo
-        Dim v_tachometer As Long
-        Dim c_tachometer As Long
+        Dim v_schlüssel As Long
+        Dim c_schlüssel As Long
 
         Dim compareBlock As class_statics_imRam = DirectCast(obj, class_statics_imRam)
         ' For example block 2, data_3=1, data_4=0, data_5=5 gives 2,000,000 + 1,005 = 2,001,005.
-        v_tachometer = block * 1000 * 1000L
-        c_tachometer = compareBlock.block * 1000 * 1000L
-        v_tachometer = v_tachometer + ((data_3 + data_4 * 7) * 1000 + data_5)
-        c_tachometer = c_tachometer + ((compareBlock.data_3 + compareBlock.data_4 * 7) * 1000 + compareBlock.data_5)
+        v_schlüssel = block * 1000 * 1000L
+        c_schlüssel = compareBlock.block * 1000 * 1000L
+        v_schlüssel = v_schlüssel + ((data_3 + data_4 * 7) * 1000 + data_5)
+        c_schlüssel = c_schlüssel + ((compareBlock.data_3 + compareBlock.data_4 * 7) * 1000 + compareBlock.data_5)
 
-        If v_tachometer < c_tachometer Then
+        If v_schlüssel < c_schlüssel Then
             Return -1
-        ElseIf v_tachometer > c_tachometer Then
+        ElseIf v_schlüssel > c_schlüssel Then
             Return 1
         Else
             Return 0

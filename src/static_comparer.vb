@@ -15,16 +15,16 @@ Public Class static_comparer
             ' if the blocks are inequal, use their comparsion as result
             Return x.block.CompareTo(y.block)
         Else
-            ' compare mileage if they block are equal
+            ' compare the offsets if the blocks are equal
             If x.data_3.CompareTo(y.data_3) <> 0 Then
-                ' if the 100k differs, use it as comparison result
+                ' if data_3 differs, use it as comparison result
                 Return x.data_3.CompareTo(y.data_3)
             Else
                 If x.data_4.CompareTo(y.data_4) <> 0 Then
-                    ' if the 1000km differs, use it
+                    ' if data_4 differs, use it
                     Return x.data_4.CompareTo(y.data_4)
                 Else
-                    ' otherwise, the mileages are equal
+                    ' otherwise, the offsets are equal
                     Return 0
                 End If
 
