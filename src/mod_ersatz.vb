@@ -214,7 +214,7 @@ Module mod_ersatz
                 'zufällige Ersatz-ID ermitteln:
                 ersatz_index = CInt(ersatz(mod_system.GetRandom(0, ersatz.Count - 1)))
             Else
-                ersatz_index = CInt((ersatz(0)))
+                ersatz_index = CInt(ersatz(0))
             End If
             'map_z aktualisieren!
             map_z = ersatz_index

@@ -32,15 +32,15 @@ Module mod_export
         Dim reader As New BinaryReader(stream_karte)
 
         ' Both bounds are inclusive.
-        For x = Int(x_von) To Int(x_bis)
-            For y = Int(y_von) To Int(y_bis)
+        For x = x_von To x_bis
+            For y = y_von To y_bis
                 block = get_block(x, y)
                 zelle = get_zelle(x, y)
                 block_abstand = CInt(block * blocklänge)
                 block_data = datei_get_data_cell(reader, block_abstand, zelle)
                 ' Coordinates are written relative to the region origin. For example, with x_von
                 ' 100, x = 103 is written as 3.
-                block_data = Int(x - x_von) & "#" & Int(y - y_von) & "#" & block_data
+                block_data = (x - x_von) & "#" & (y - y_von) & "#" & block_data
                 block_data = "<MAP>{" & block_data & "}"
                 x_block.Add(block_data)
             Next

@@ -14,8 +14,7 @@ Module mod_import
         ' file.
         Dim karte As Byte() = load_karte(pfad_map)
         Dim statidx As Byte() = load_staidx(pfad_staidx)
-        Dim statics As New List(Of class_statics_imRam)
-        statics = load_statics(pfad_statics, statidx)
+        Dim statics As List(Of class_statics_imRam) = load_statics(pfad_statics, statidx)
         ' VB array bounds are inclusive, so each dimension has one entry beyond the last cell
         ' coordinate.
         Dim karte_küste_static_übersicht(map_breite * 8, map_hoehe * 8) As Boolean
@@ -108,8 +107,8 @@ Module mod_import
                         id_byte_1 = eingabe(2)
                         id_byte_2 = eingabe(3)
                         z_pos_block = eingabe(4)
-                        längen = längen + Int(x_von)
-                        höhen = höhen + Int(y_von)
+                        längen = längen + x_von
+                        höhen = höhen + y_von
                         ' A cell shifted outside the map is skipped entirely and does not count
                         ' towards x_bis/y_bis. For example, x 10 with x_von 500 lands at 510.
                         If (längen < map_breite * 8 And höhen < map_hoehe * 8) And längen >= 0 And höhen >= 0 Then  'ACHTUNG: Es muss beachtet werden dass die Sichtbereichsgrenzen über den dargestellten Bereich hinausgehen können! 
@@ -162,8 +161,8 @@ Module mod_import
                 gelesene_zeilen += 1
                 ' Progress is reported only when the whole percentage rises, so a pass makes at
                 ' most about 100 reports.
-                If Int(prozent(gelesene_zeilen, dateilänge)) > prozent_z Then
-                    prozent_z = Int(prozent(gelesene_zeilen, dateilänge))
+                If prozent(gelesene_zeilen, dateilänge) > prozent_z Then
+                    prozent_z = prozent(gelesene_zeilen, dateilänge)
                     worker.ReportProgress(prozent_z)
                 End If
                 auslesen = leseobjekt_karte_map.ReadLine
@@ -225,9 +224,9 @@ Module mod_import
                         ' values.
                         längen = eingabe(3)
                         höhen = eingabe(4)
-                        längen = längen + Int(x_von)
+                        längen = längen + x_von
 
-                        höhen = höhen + Int(y_von)
+                        höhen = höhen + y_von
 
                         id_int = get_ersatz_id(ersatz_tile, byte_to_integer(id_byte_1, id_byte_2), z_pos_zelle, [static])
                         If (längen < map_breite * 8 And höhen < map_hoehe * 8 And längen >= 0 And höhen >= 0) And Not id_int = -1 Then

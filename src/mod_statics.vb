@@ -110,7 +110,7 @@ Module mod_statics
         Dim data_5 As Byte = data_5_array(0)
         ' Only the low two bytes of the tile id are stored, so ids above 65535 lose their upper
         ' bits.
-        Dim TileID_array As Byte() = BitConverter.GetBytes(CInt(TileID))
+        Dim TileID_array As Byte() = BitConverter.GetBytes(TileID)
         Dim data_1 As Byte = TileID_array(0)
         Dim data_2 As Byte = TileID_array(1)
         statics.Add(New class_statics_imRam(block, data_1, data_2, data_3, data_4, data_5, 0, 0))

@@ -1074,7 +1074,6 @@ Module mod_system
 
         BMP_HEADER(reader)
         reader.BaseStream.Position = bild_start - 1
-        reader.BaseStream.Position = bild_start - 1
 
         ' liest die RGB-Farben ein
         karte_unten = reader.ReadBytes(bild_pixel).ToList

@@ -285,8 +285,7 @@ Module read_bitmap
                             ' surrounded by sea or lie near the edge get -5 instead.
                             Karte(i + 2) = bytearry(0)
                         ElseIf f_tile_ist_meer(Meere_ID, tileID) <> 0 Then 'bei meer dann textur einfügen, damit die Meereshöhe passt
-                            bytearry = BitConverter.GetBytes(-5)
-                            Karte(i + 2) = bytearry(0)
+                            Karte(i + 2) = allgemein_pos_meer
                         End If
 
                         ' Progress is only reported from cells that are processed, so it can jump
@@ -423,7 +422,7 @@ Module read_bitmap
                                     ' stored negative height such as -5 (251) counts as higher
                                     ' than any positive one. A value is only written when it
                                     ' lowers the stored one.
-                                    If CInt(karte(ersatzposition + 2)) > CInt(bytevar(0)) Then
+                                    If karte(ersatzposition + 2) > bytevar(0) Then
                                         If ersatz <> 0 Then
                                             karte(ersatzposition + 2) = bytevar(0)
                                             hoehenindex = bytevar(0)
