@@ -88,10 +88,10 @@ Module read_bitmap
         anzahlBytes = map_hoehe * 8 * (map_breite * 8) 'auslesen der größe für progressreport
         'erzeugen der gewünschten Kartenressource 
         If IsNothing(eKarte) Then 'Karte erzeugen
-            ' The buffer holds 3 bytes per cell plus the 4-byte header of each of the lastbyte
-            ' blocks. Cell bytes of a block start 4 bytes after block*blocklänge.
-            Dim lastbyte As Integer = map_breite * map_hoehe 'letzter btye wert
-            ReDim eKarte((map_breite * 8 * map_hoehe * 8 * 3) + (lastbyte * 4) - 1)
+            ' The buffer holds 3 bytes per cell plus the 4-byte header of each block. Cell bytes
+            ' of a block start 4 bytes after block*blocklänge.
+            Dim anzahl_blöcke As Integer = map_breite * map_hoehe
+            ReDim eKarte((map_breite * 8 * map_hoehe * 8 * 3) + (anzahl_blöcke * 4) - 1)
         End If
         worker.ReportProgress(5013)
         For j = 1 To anzahlBytes
