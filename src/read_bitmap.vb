@@ -338,7 +338,7 @@ Module read_bitmap
                         Do While (f_ggruppe(gruppe, ID, ID_2) And (pos_y + ballung_y < map_hoehe * 8))
                             ballung_y += 1
                             'jetzt next y suchen bis größe vorbei ist
-                            ID_2 = f_map_get_tileid(f_map_get_index(x, pos_y + ballung_y), karte)
+                            If pos_y + ballung_y < map_hoehe * 8 Then ID_2 = f_map_get_tileid(f_map_get_index(x, pos_y + ballung_y), karte)
                         Loop
                         'funktioniert auch, wenn man dauerhaft im ballungsraum ist, der die komplette gruppe enthält, dann hört der Ersatz einfach auf der anderen Seite auf
                         hoehenstufe = ballung_y
@@ -402,7 +402,7 @@ Module read_bitmap
                         Dim ID_2 As Integer = f_map_get_tileid(f_map_get_index(pos_x + ballung_x, y), karte)
                         Do While (f_ggruppe(gruppe, ID, ID_2) And (pos_x + ballung_x < map_breite * 8))
                             ballung_x += 1
-                            ID_2 = f_map_get_tileid(f_map_get_index(pos_x + ballung_x, y), karte)
+                            If pos_x + ballung_x < map_breite * 8 Then ID_2 = f_map_get_tileid(f_map_get_index(pos_x + ballung_x, y), karte)
                         Loop
                         hoehenstufe = ballung_x
                         Dim hoehenmitte As Integer = CInt(hoehenstufe / 2)

@@ -118,13 +118,14 @@ Public Class KartenTests
     Sub Berghöhen_steigen_zur_Mitte_eines_Texturfelds()
         Regeln("{MAP}", "00FF00 : 3", "FF0000 : 228", "{ZMAP}", "000000 : 0",
                "{AUTO-BERG} // Textur : Stufe : Höhe", "228 : 0 : 0", "228 : 1 : 10", "228 : 2 : 20", "228 : 3 : 30")
-        Bitmaps(Function(x, y) If(x >= 20 And x < 26 And y >= 20 And y < 26, &HFF0000, &HFF00))
+        ' The second field lies in the map's south-east corner: its runs end at both edges.
+        Bitmaps(Function(x, y) If((x >= 20 And x < 26 And y >= 20 And y < 26) Or (x >= 58 And y >= 58), &HFF0000, &HFF00))
 
         Erzeuge(AutoBerg:=True)
 
         Dim karte = File.ReadAllBytes(map)
         Assert.Equal(30, Z(karte, 23, 23))
-        For Each rand In {Z(karte, 20, 23), Z(karte, 25, 23), Z(karte, 23, 20), Z(karte, 23, 25)}
+        For Each rand In {Z(karte, 20, 23), Z(karte, 25, 23), Z(karte, 23, 20), Z(karte, 23, 25), Z(karte, 63, 63)}
             Assert.InRange(rand, 1, 29)
         Next
         Assert.Equal(0, Z(karte, 19, 23))
