@@ -332,13 +332,12 @@ Module read_bitmap
                         Dim pos_y As Integer = y 'y position der Ersten merken
                         Dim ballung_y As Integer = 0 'ballungsraumgröße
                         'höhe wie groß - mit jetziger zurseit einsortieren
-                        Dim ID_2 As Integer = f_map_get_tileid(f_map_get_index(x, pos_y + ballung_y), karte)
                         ' The run starts at the current cell, which always matches its own group,
-                        ' so ballung_y is at least 1.
-                        Do While (f_ggruppe(gruppe, ID, ID_2) And (pos_y + ballung_y < map_hoehe * 8))
+                        ' so ballung_y is at least 1. It ends at the map's edge, whose next cell
+                        ' is not read.
+                        Do While pos_y + ballung_y < map_hoehe * 8 AndAlso f_ggruppe(gruppe, ID, f_map_get_tileid(f_map_get_index(x, pos_y + ballung_y), karte))
                             ballung_y += 1
                             'jetzt next y suchen bis größe vorbei ist
-                            If pos_y + ballung_y < map_hoehe * 8 Then ID_2 = f_map_get_tileid(f_map_get_index(x, pos_y + ballung_y), karte)
                         Loop
                         'funktioniert auch, wenn man dauerhaft im ballungsraum ist, der die komplette gruppe enthält, dann hört der Ersatz einfach auf der anderen Seite auf
                         hoehenstufe = ballung_y
@@ -399,10 +398,8 @@ Module read_bitmap
                         Dim pos_x As Integer = x 'x position der Ersten merken
                         Dim ballung_x As Integer = 0 'ballungsraumgröße
                         'höhe wie groß - mit jetziger zurseit einsortieren
-                        Dim ID_2 As Integer = f_map_get_tileid(f_map_get_index(pos_x + ballung_x, y), karte)
-                        Do While (f_ggruppe(gruppe, ID, ID_2) And (pos_x + ballung_x < map_breite * 8))
+                        Do While pos_x + ballung_x < map_breite * 8 AndAlso f_ggruppe(gruppe, ID, f_map_get_tileid(f_map_get_index(pos_x + ballung_x, y), karte))
                             ballung_x += 1
-                            If pos_x + ballung_x < map_breite * 8 Then ID_2 = f_map_get_tileid(f_map_get_index(pos_x + ballung_x, y), karte)
                         Loop
                         hoehenstufe = ballung_x
                         Dim hoehenmitte As Integer = CInt(hoehenstufe / 2)
