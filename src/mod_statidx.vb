@@ -23,10 +23,7 @@ Module mod_statidx
     Function build_staidx(ByVal worker As System.ComponentModel.BackgroundWorker, ByVal statics_imRam As List(Of class_statics_imRam), ByVal map_breite As Integer, ByVal map_hoehe As Integer) As Byte()
         Dim statics_aktueller_block As Integer = 0
         Dim statics_vorheriger_block As Integer = 0
-        Dim spos As Integer
         Dim position_start As Integer = 0
-        Dim position_laenge_byte As Byte()
-        Dim position_start_byte As Byte()
         Dim position_länge As Integer = 0
         Dim erster_durchlauf As Boolean = True
         ' Blocks without records keep an all-zero entry, which staidx_get_länge reads as length 0
@@ -45,25 +42,7 @@ Module mod_statidx
             ' Worked example: if block 5 holds 3 records starting at byte 21, entry bytes 60 to 63
             ' get 21 and bytes 64 to 71 get 21 twice.
             If Not statics_vorheriger_block = statics_aktueller_block Then
-                spos = statics_vorheriger_block * StaticBlocklänge
-
-                position_start_byte = BitConverter.GetBytes(position_start)
-                position_laenge_byte = BitConverter.GetBytes(position_länge)
-
-                staidx(spos + 0) = position_start_byte(0)
-                staidx(spos + 1) = position_start_byte(1)
-                staidx(spos + 2) = position_start_byte(2)
-                staidx(spos + 3) = position_start_byte(3)
-
-                staidx(spos + 4) = position_laenge_byte(0)
-                staidx(spos + 5) = position_laenge_byte(1)
-                staidx(spos + 6) = position_laenge_byte(2)
-                staidx(spos + 7) = position_laenge_byte(3)
-
-                staidx(spos + 8) = position_laenge_byte(0)
-                staidx(spos + 9) = position_laenge_byte(1)
-                staidx(spos + 10) = position_laenge_byte(2)
-                staidx(spos + 11) = position_laenge_byte(3)
+                staidx_setze_eintrag(staidx, statics_vorheriger_block, position_start, position_länge)
 
                 ' Record offsets are consecutive, so the next block starts where this one ended.
                 position_start += position_länge
@@ -75,10 +54,17 @@ Module mod_statidx
             worker.ReportProgress((prozent((position_start / 7), statics_imRam.Count)) + 1001)
         Next
         'for last block - must be set manualy
-        spos = statics_aktueller_block * StaticBlocklänge
+        staidx_setze_eintrag(staidx, statics_aktueller_block, position_start, position_länge)
 
-        position_start_byte = BitConverter.GetBytes(position_start)
-        position_laenge_byte = BitConverter.GetBytes(position_länge)
+        Return staidx
+    End Function
+
+
+    ' Writes a block's 12-byte entry: the start, then the length twice.
+    Private Sub staidx_setze_eintrag(ByVal staidx As Byte(), ByVal block As Integer, ByVal position_start As Integer, ByVal position_länge As Integer)
+        Dim spos As Integer = block * StaticBlocklänge
+        Dim position_start_byte As Byte() = BitConverter.GetBytes(position_start)
+        Dim position_laenge_byte As Byte() = BitConverter.GetBytes(position_länge)
 
         staidx(spos + 0) = position_start_byte(0)
         staidx(spos + 1) = position_start_byte(1)
@@ -94,10 +80,7 @@ Module mod_statidx
         staidx(spos + 9) = position_laenge_byte(1)
         staidx(spos + 10) = position_laenge_byte(2)
         staidx(spos + 11) = position_laenge_byte(3)
-
-        Return staidx
-    End Function
-
+    End Sub
 
     Sub write_staidx(ByVal pfad_staidx As String, ByVal staidx As Byte())
         Dim FS_OUT As New FileStream(pfad_staidx, FileMode.Create)
